@@ -825,9 +825,9 @@ Public Class clsRALBETO_Pro
                     Dim iy, im, id As Integer
                     Dim sy, sm, sd As String
 
-                    sy = datReg3Date.Substring(6, 4)
-                    sm = datReg3Date.Substring(3, 2)
-                    sd = datReg3Date.Substring(0, 2)
+                    sy = sReg3DateSt.Substring(6, 4)
+                    sm = sReg3DateSt.Substring(3, 2)
+                    sd = sReg3DateSt.Substring(0, 2)
 
                     If IsNumeric(sd) Then
                         id = CInt(sd)
