@@ -397,7 +397,7 @@ Err_Init:
         strPicNameDummy = Trim(lblPicFile.Text)
         If strPicNameDummy <> "" Then
             If Dir(gPath & "\DBImg\" & strPicNameDummy) <> "" Then
-                picPicture.Image = System.Drawing.Image.FromFile(gPath & "\DBImg\" & strPicNameDummy)
+                picPicture.Image = System.Drawing.Image.FromFile(gPath & "/DBImg/" & strPicNameDummy)
                 ' These are read from the box, so they match the image size only while SizeMode is
                 ' AutoSize.
                 mPicHeight = picPicture.Height

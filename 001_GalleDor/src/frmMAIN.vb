@@ -100,14 +100,14 @@ Public Class frmMain
 
         ' Each of these files must exist under gPath\db with the extension in gsExtensionPic.
         ' Image.FromFile throws when a file is missing.
-        Me.utvTree.Appearance.ImageBackground = System.Drawing.Image.FromFile(gPath & "\db\leftpan" & gsExtensionPic)
-        Me.picIsMandatoryIcon.Image = System.Drawing.Image.FromFile(gPath & "\db\excl" & gsExtensionPic)
-        Me.picIsDoneIcon.Image = System.Drawing.Image.FromFile(gPath & "\db\tick" & gsExtensionPic)
-        Me.picSpacerIcon.Image = System.Drawing.Image.FromFile(gPath & "\db\space" & gsExtensionPic)
-        Me.panPreview.BackgroundImage = System.Drawing.Image.FromFile(gPath & "\db\rightpan" & gsExtensionPic)
-        Me.picTopLogo.Image = System.Drawing.Image.FromFile(gPath & "\db\rightpantop" & gsExtensionPic)
-        Me.picBottomLine.Image = System.Drawing.Image.FromFile(gPath & "\db\rightpanbot" & gsExtensionPic)
-        Me.picBottomLogo.Image = System.Drawing.Image.FromFile(gPath & "\db\rightpanright" & gsExtensionPic)
+        Me.utvTree.Appearance.ImageBackground = System.Drawing.Image.FromFile(gPath & "/db/leftpan" & gsExtensionPic)
+        Me.picIsMandatoryIcon.Image = System.Drawing.Image.FromFile(gPath & "/db/excl" & gsExtensionPic)
+        Me.picIsDoneIcon.Image = System.Drawing.Image.FromFile(gPath & "/db/tick" & gsExtensionPic)
+        Me.picSpacerIcon.Image = System.Drawing.Image.FromFile(gPath & "/db/space" & gsExtensionPic)
+        Me.panPreview.BackgroundImage = System.Drawing.Image.FromFile(gPath & "/db/rightpan" & gsExtensionPic)
+        Me.picTopLogo.Image = System.Drawing.Image.FromFile(gPath & "/db/rightpantop" & gsExtensionPic)
+        Me.picBottomLine.Image = System.Drawing.Image.FromFile(gPath & "/db/rightpanbot" & gsExtensionPic)
+        Me.picBottomLogo.Image = System.Drawing.Image.FromFile(gPath & "/db/rightpanright" & gsExtensionPic)
 
         ' This runs after the image is loaded because AutoSize resizes the box to the image.
         ' The offsets keep the logo 4 px from the right edge and 3 px from the bottom edge of

@@ -19,7 +19,7 @@ Public Class frmInfo
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
         Text = "Unlock the " & sWhat
         Width = 560
-        Height = 480
+        Height = 380
         btnPhoneFax.Text = sPhoneFaxButtons
         txtBoxCode.Width = 300
         txtEmail.Width = 300

@@ -57,6 +57,7 @@ Namespace UltraWinTree
             For Each r In Rows()
                 If r.Node Is n AndAlso (r.Top < -AutoScrollPosition.Y OrElse r.Top + r.H > ClientSize.Height - AutoScrollPosition.Y) Then
                     AutoScrollPosition = New Point(0, r.Top)
+                    Invalidate()
                 End If
             Next
         End Sub
@@ -131,6 +132,17 @@ Namespace UltraWinTree
                 Next
             Next
             MyBase.OnPaint(e)
+        End Sub
+
+        ' The background stays put, so a scroll repaints everything.
+        Protected Overrides Sub OnScroll(se As ScrollEventArgs)
+            MyBase.OnScroll(se)
+            Invalidate()
+        End Sub
+
+        Protected Overrides Sub OnMouseWheel(e As MouseEventArgs)
+            MyBase.OnMouseWheel(e)
+            Invalidate()
         End Sub
 
         ' A click on the expander box toggles the node, elsewhere on the row selects it.
