@@ -2,7 +2,7 @@
 ''' Plays the person at the screen: a timer on the test's own thread, which keeps ticking inside the
 ''' program's modal windows, answers every message box (noted as "caption|text", answered with the
 ''' button Answers names for its caption, else Yes, else the first) and runs each step once its window is open.
-''' A step that waits over a minute fails the script and closes every window, so init returns.
+''' A step that fails, or waits over a minute, fails the script and closes every window, so init returns.
 ''' </summary>
 Friend Class UiScript
     Friend ReadOnly Messages As New List(Of String)
@@ -67,16 +67,24 @@ Friend Class UiScript
             Dim objOnce As New Timer With {.Interval = 1}
             AddHandler objOnce.Tick, Sub()
                                          objOnce.Stop()
-                                         subAct()
+                                         Try
+                                             subAct()
+                                         Catch ex As Exception
+                                             Abandon(ex.ToString())
+                                         End Try
                                      End Sub
             objOnce.Start()
         ElseIf m_objSteps.Count > 0 AndAlso Now.Subtract(m_dateWaitSince).TotalSeconds > 60 Then
-            Failure = "A step waited over a minute; windows open: " & String.Join(", ", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name))
-            m_objSteps.Clear()
-            Answers.Clear()
-            For Each f As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
-                f.Close()
-            Next
+            Abandon("A step waited over a minute; windows open: " & String.Join(", ", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name)))
         End If
+    End Sub
+
+    Private Sub Abandon(ByVal strFailure As String)
+        If Failure Is Nothing Then Failure = strFailure
+        m_objSteps.Clear()
+        Answers.Clear()
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
+            f.Close()
+        Next
     End Sub
 End Class

@@ -7,7 +7,7 @@ Public Class frmAbout
     Public Sub New()
         Dim cmdOK As New Button
         Dim lblAbout As New Label
-        lblAbout.Text = "GARLENIA Advanced Induction" & vbCrLf & "Version " & Application.ProductVersion
+        lblAbout.Text = "GARLENIA Advanced Induction" & vbCrLf & "Version " & GetType(frmAbout).Assembly.GetName().Version.ToString()
         lblAbout.Dock = DockStyle.Fill
         lblAbout.TextAlign = ContentAlignment.MiddleCenter
         cmdOK.Text = "OK"

@@ -398,10 +398,9 @@ Err_Init:
         If strPicNameDummy <> "" Then
             If Dir(gPath & "\DBImg\" & strPicNameDummy) <> "" Then
                 picPicture.Image = System.Drawing.Image.FromFile(gPath & "/DBImg/" & strPicNameDummy)
-                ' These are read from the box, so they match the image size only while SizeMode is
-                ' AutoSize.
-                mPicHeight = picPicture.Height
-                mPicWidth = picPicture.Width
+                ' The picture's own size: the hidden box is not sized to it yet under Mono.
+                mPicHeight = picPicture.Image.Height
+                mPicWidth = picPicture.Image.Width
                 PositionPictureInFormOrShowOversize()
             End If
         End If

@@ -526,7 +526,7 @@ Public Class frmMain
         If strTopic = "" Then
             Help.ShowHelp(Me, HelpProvider1.HelpNamespace)
         Else
-            Help.ShowHelp(Me, HelpProvider1.HelpNamespace, HelpNavigator.Topic, strTopic)
+            Help.ShowHelp(Me, HelpProvider1.HelpNamespace, strTopic)
         End If
 
     End Sub

@@ -49,9 +49,10 @@ Public Class LicenceTests
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible AndAlso f.DialogResult = DialogResult.None Then
+                                   Dim b As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(x) x.Text.Replace("&", "") = sButton)
+                                   If f.GetType().Name = "MessageBoxForm" AndAlso b IsNot Nothing AndAlso b.CanSelect AndAlso f.DialogResult = DialogResult.None Then
                                        Shown.Add(f.Text & "|" & CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
-                                       f.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = sButton).PerformClick()
+                                       b.PerformClick()
                                    End If
                                Next
                            End Sub
