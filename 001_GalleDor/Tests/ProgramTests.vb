@@ -319,6 +319,8 @@ Public Class ProgramTests
                           objSeen.AddRange({m.lblModuleDescription.Text, m.cmdStartButton.Visible, m.chkRandom.Visible, m.picPreview.Visible})
                           m.utvTree.GetNodeByKey("K101").Selected = True
                           objSeen.AddRange({m.lblModuleDescription.Text, m.chkRandom.Visible, m.picPreview.Visible})
+                          m.utvTree.GetNodeByKey("K102").Selected = True
+                          objSeen.Add(m.lblModuleDescription.Text)
                           m.utvTree.GetNodeByKey("K100").Selected = True
                           objSeen.AddRange({m.cmdStartButton.Visible, m.lblModuleDescription.Visible, m.picPreview.Visible, gLeafAction, gCurSection})
                           Click(m, "Exit Program")
@@ -326,7 +328,7 @@ Public Class ProgramTests
         RunProgram()
 
         Assert.Equal(New Object() {"Questions and answers on cargo operations.", True, True, False,
-                     "An overview of the course and how to use it.", False, True,
+                     "An overview of the course and how to use it.", False, True, "A short film introducing the GARLENIA carrier.",
                      False, False, False, "", 1}, objSeen.ToArray())
     End Sub
 

@@ -94,9 +94,7 @@ Module [GLOBAL]
     End Function
 
     Friend Function glob_GetUserID(ByVal strEmpID As String) As Integer
-        Dim objTable As DataTable = priv_Select("SELECT ID FROM CAND_CANDIDATES WHERE CAND_EMPLOYEE_ID = ?", strEmpID)
-        If objTable.Rows.Count = 0 Then Return 0
-        Return glob_GetDBInt(objTable.Rows(0), "ID")
+        Return priv_SelectID("SELECT ID FROM CAND_CANDIDATES WHERE CAND_EMPLOYEE_ID = ?", strEmpID)
     End Function
 
     Friend Function glob_OpenSessionExists(ByVal strEmpID As String) As Boolean
@@ -105,9 +103,7 @@ Module [GLOBAL]
     End Function
 
     Friend Function glob_GetProfileIDfromType(ByVal strProfileName As String) As Integer
-        Dim objTable As DataTable = priv_Select("SELECT ID FROM PROF_PROFILES WHERE PROF_NAME = ?", strProfileName)
-        If objTable.Rows.Count = 0 Then Return 0
-        Return glob_GetDBInt(objTable.Rows(0), "ID")
+        Return priv_SelectID("SELECT ID FROM PROF_PROFILES WHERE PROF_NAME = ?", strProfileName)
     End Function
 
     Friend Sub glob_UpdateCandidateProfile(ByVal intUserID As Integer, ByVal intProfileID As Integer)
@@ -155,6 +151,15 @@ Module [GLOBAL]
         objAdapter.SelectCommand = priv_Command(strSQL, objValues)
         objAdapter.Fill(objTable)
         Return objTable
+    End Function
+
+    ''' <summary>
+    ''' The ID of the first row the query finds, or 0.
+    ''' </summary>
+    Private Function priv_SelectID(ByVal strSQL As String, ByVal strValue As String) As Integer
+        Dim objTable As DataTable = priv_Select(strSQL, strValue)
+        If objTable.Rows.Count = 0 Then Return 0
+        Return glob_GetDBInt(objTable.Rows(0), "ID")
     End Function
 
     Private Sub priv_Execute(ByVal strSQL As String, ByVal ParamArray objValues() As Object)
