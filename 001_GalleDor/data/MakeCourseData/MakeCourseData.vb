@@ -22,7 +22,7 @@ Module MakeCourseData
         Directory.CreateDirectory(Path.Combine(strOut, "Movies"))
 
         Dim objTree As New FPSOTreeClass.clsFPSOTree
-        Dim strIDs As New List(Of String)
+        Dim objNodeIDs As New Dictionary(Of String, Integer)
         For Each strLine As String In File.ReadAllLines(Path.Combine(strData, "CourseTree.txt"))
             If strLine.StartsWith("#") OrElse strLine.Trim = "" Then Continue For
             Dim f() As String = strLine.Split(ControlChars.Tab)
@@ -30,7 +30,7 @@ Module MakeCourseData
                 .ChildIndex = CInt(f(3)), .SectionNumber = CInt(f(4)), .NodeText = f(5), .LeafAction = f(6),
                 .LeafParameter = f(7), .PreviewImage = f(8), .RightIcon = f(9), .LeafDescription = f(10)}
             objTree.NodeData.Add(objNode.NodeKey, objNode)
-            strIDs.Add(f(0))
+            objNodeIDs.Add(objNode.NodeKey, CInt(f(0)))
             If objNode.LeafAction = "DIRECTOR" Then File.WriteAllText(Path.Combine(strOut, "Movies", objNode.LeafParameter), "")
         Next
         For Each objNode As FPSOTreeClass.clsFPSONode In objTree.NodeData.Values
@@ -47,15 +47,12 @@ Module MakeCourseData
             Using objCommand As New Mono.Data.Sqlite.SqliteCommand(File.ReadAllText(Path.Combine(strData, "GARLENIATraining.sql")), objConnection)
                 objCommand.ExecuteNonQuery()
             End Using
-            Dim i As Integer = 0
-            For Each strLine As String In File.ReadAllLines(Path.Combine(strData, "CourseTree.txt"))
-                If strLine.StartsWith("#") OrElse strLine.Trim = "" Then Continue For
+            For Each objNodeID As KeyValuePair(Of String, Integer) In objNodeIDs
                 Using objCommand As New Mono.Data.Sqlite.SqliteCommand("INSERT INTO NODE_TREE_NODES (ID, NODE_KEY) VALUES (@ID, @KEY)", objConnection)
-                    objCommand.Parameters.AddWithValue("@ID", CInt(strIDs(i)))
-                    objCommand.Parameters.AddWithValue("@KEY", strLine.Split(ControlChars.Tab)(1))
+                    objCommand.Parameters.AddWithValue("@ID", objNodeID.Value)
+                    objCommand.Parameters.AddWithValue("@KEY", objNodeID.Key)
                     objCommand.ExecuteNonQuery()
                 End Using
-                i += 1
             Next
         End Using
 
