@@ -73,7 +73,7 @@ Public Class LicenceTests
     End Sub
 
     <Fact>
-    Public Sub UnlockDialogRefusesWrongCodeAndTheServiceRefuses()
+    Public Sub UnlockDialogRefusesAnEmptyOrWrongCodeAndTheServiceRefuses()
         Seed(Today.AddDays(-40), "XX/01/2000")
         Dim oGuard As clsRALBETO_Pro = NewGuard(), sMsg As String = ""
         Assert.Equal(9258L, oGuard.PCk(sMsg))
@@ -88,7 +88,11 @@ Public Class LicenceTests
             Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:" & iPort & "/")
             Dim f As New frmInfo With {.sWebServiceAddressForTest = "http://unlock.example/unlockservice/test.htm", .sProduct = oGuard.Product,
                 .sSN = oGuard.GetSerialNumber(), .objBL = oGuard, .sWhat = "program", .sPhoneFaxButtons = "Phone/Fax", .sPhoneFax = "Call 0000."}
+            Dim bOpenAfterEmpty As Boolean
             AddHandler f.Shown, Sub()
+                                    f.txtCode.Text = " - "
+                                    f.btnCode.PerformClick()
+                                    bOpenAfterEmpty = f.Visible
                                     f.txtCode.Text = "0123-4567-89AB-CDEF-01"
                                     f.btnCode.PerformClick()
                                     f.txtBoxCode.Text = "BOX-42"
@@ -100,11 +104,13 @@ Public Class LicenceTests
             f.ShowDialog()
             t.Stop()
             Assert.Equal(9258.0, f.dVal)
-            Assert.Equal(3, Shown.Count)
-            Assert.Equal("Unlock|This is not a valid registration code.", Shown(0))
-            Assert.StartsWith("Unlock over the Internet|The unlock service gave no code.", Shown(1))
-            Assert.Contains("No unlock code is issued for box code 'BOX-42'", Shown(1))
-            Assert.Equal("Phone/Fax|Call 0000.", Shown(2))
+            Assert.True(bOpenAfterEmpty)
+            Assert.Equal(4, Shown.Count)
+            Assert.Equal("Unlock|There is no unlock code to check.", Shown(0))
+            Assert.Equal("Unlock|This is not a valid registration code.", Shown(1))
+            Assert.StartsWith("Unlock over the Internet|The unlock service gave no code.", Shown(2))
+            Assert.Contains("No unlock code is issued for box code 'BOX-42'", Shown(2))
+            Assert.Equal("Phone/Fax|Call 0000.", Shown(3))
         Finally
             oService.Kill()
         End Try

@@ -60,7 +60,10 @@ Public Class frmInfo
 
     Private Sub Store(ByVal sCode As String)
         Dim sMsg As String = ""
-        If objBL.Rg(sCode, sMsg) Then
+        ' Rg cannot take a code that is empty once its spaces and dashes are gone: it is refused here.
+        If Replace(Trim(sCode), "-", "") = "" Then
+            MsgBox("There is no unlock code to check.", MsgBoxStyle.Exclamation, "Unlock")
+        ElseIf objBL.Rg(sCode, sMsg) Then
             If sMsg <> "" Then MsgBox(sMsg, MsgBoxStyle.Information, "Unlock")
             dVal = 9257
             Close()
