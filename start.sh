@@ -13,7 +13,7 @@ trap "kill $! 2> /dev/null" EXIT
 # second instance, by process name, sees the first one.
 cp -u "$(command -v mono-sgen)" "$program/GalleDor"
 cd "$program"
-export MONO_IOMAP=all http_proxy=http://127.0.0.1:$port/ MONO_HELP_VIEWER=$program/HelpViewer.exe
+export MONO_IOMAP=all http_proxy=http://127.0.0.1:$port/ MONO_HELP_VIEWER=$program/HelpViewer
 if [ -n "${DISPLAY:-}" ]; then
   ./GalleDor GalleDor.exe
 else

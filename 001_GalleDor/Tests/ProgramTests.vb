@@ -457,7 +457,7 @@ Public Class ProgramTests
     <Fact>
     Public Sub HelpAboutAndInternetUpdateOpenTheirWindows()
         Dim strAbout As String = ""
-        Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", Application.StartupPath & "/HelpViewer.exe")
+        Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", Application.StartupPath & "/HelpViewer")
         LogOnNew("Lee", "Amy", "INDUCTION")
         Script.OnMain(Sub(m)
                           Click(m, "Help Manual")
@@ -475,7 +475,7 @@ Public Class ProgramTests
             Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", Nothing)
         End Try
         Threading.Thread.Sleep(3000)
-        Dim objViewers As List(Of Process) = Started("HelpViewer.exe"), objUpdaters As List(Of Process) = Started("WiseUpdt.exe")
+        Dim objViewers As List(Of Process) = Started("HelpViewer.exe"), objUpdaters As List(Of Process) = Started("WiseUpdtWindow.exe")
         For Each objProcess As Process In objViewers.Concat(objUpdaters)
             objProcess.Kill()
         Next

@@ -1,6 +1,6 @@
 ' Stand-in for the HTML Help (.chm) viewer, which this machine lacks. Mono's Help.ShowHelp starts the program
-' named in MONO_HELP_VIEWER with one argument, "file" or "file::/page"; this window says which file and page
-' were asked for and whether the file is there.
+' named in MONO_HELP_VIEWER (the script HelpViewer beside this window, which runs it) with one argument,
+' "file" or "file::/page"; this window says which file and page were asked for and whether the file is there.
 Module HelpViewer
     Sub Main(ByVal args As String())
         Dim sFile As String = IIf(args.Length > 0, String.Join(" ", args), "")

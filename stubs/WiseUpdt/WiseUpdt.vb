@@ -1,5 +1,6 @@
 ' Stand-in for WiseUpdt.exe, the Internet updater, which this machine lacks: it says in a window that no
-' update server is reachable from here.
+' update server is reachable from here. Built as WiseUpdtWindow.exe; the program starts it through the
+' script WiseUpdt.exe beside it.
 Module WiseUpdt
     Sub Main()
         Dim frm As New Form()
