@@ -11,7 +11,7 @@ status=0
 for tests in 002_MIRARIA/Tests/bin/Debug/net48/MIRARIA.Tests.dll 001_GalleDor/Tests/bin/Debug/net48/GalleDor.Tests.dll; do
   folder=$(dirname "$tests")
   cp "$runner"/* "$folder"
-  rm -f "$folder"/ReadMe_Seamanship*.txt
+  rm -f "$folder"/ReadMe_Seamanship*.txt "$folder"/db/*.built
   home=$(mktemp -d)
   (cd "$folder" && HOME=$home MONO_REGISTRY_PATH=$home/registry MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" \
     mono xunit.console.exe "$(basename "$tests")" -parallel none -noshadow -noappdomain) 2>&1 | tee -a "$log" || status=1

@@ -112,14 +112,15 @@ Public Class ProgramTests
         Assert.Equal("vandyk_annamarie_01/01/1980", objTrainee.Rows(0)("CAND_EMPLOYEE_ID"))
         Assert.Equal(2L, objTrainee.Rows(0)("PROF_ID"))
         Assert.True(gDisplayHelpQuickstep)
-        Assert.Equal(24L, Query("SELECT COUNT(*) FROM MAPS_MAP_SESSION_TO_NODES INNER JOIN SESS_SESSIONS ON SESS_ID = SESS_SESSIONS.ID WHERE SESS_END_DATE IS NULL").Rows(0)(0))
+        Assert.Equal(25L, Query("SELECT COUNT(*) FROM MAPS_MAP_SESSION_TO_NODES INNER JOIN SESS_SESSIONS ON SESS_ID = SESS_SESSIONS.ID WHERE SESS_END_DATE IS NULL").Rows(0)(0))
         Assert.Equal(0, intNodes)
     End Sub
 
     <Fact>
-    Public Sub DirectorModuleMarksItsNodeDoneCompletesTheSectionAndExitClosesTheSession()
+    Public Sub DirectorModuleThatCompletesTheRequiredMaterialSaysWellDoneAndExitClosesTheSession()
         Dim strTitle As String = "", strScript As String = ""
-        LogOnNew("Smith", "John", "INDUCTION")
+        SeedOpenSession("MAPP_IS_MANDATORY AND NODE_ID NOT IN (0, 1, 11)")
+        ResumeFirstSession()
         Script.OnMain(Sub(m)
                           Click(m, "GARLENIA Training")
                           Start(m, "K101")
@@ -143,6 +144,7 @@ Public Class ProgramTests
         Assert.Same(objDoneIcon, objIconShown)
         Assert.True(IsDone(11))
         Assert.True(IsDone(1))
+        Assert.True(IsDone(0))
         Assert.Contains(Script.Messages, Function(s) s.StartsWith("Required Sections Completed|Well Done"))
         Assert.Equal(Today, CDate(Query("SELECT SESS_END_DATE FROM SESS_SESSIONS").Rows(0)(0)))
     End Sub
@@ -173,11 +175,22 @@ Public Class ProgramTests
         Assert.True(IsDone(30))
     End Sub
 
-    ''' <summary>A trainee, Brown Ann born 1 Jan 1980 on profile INDUCTION, with an open session 7 whose first module is done.</summary>
-    Private Shared Sub SeedOpenSession()
+    ''' <summary>
+    ''' A trainee, Brown Ann born 1 Jan 1980 on profile INDUCTION, with an open session 7 whose first module is
+    ''' done, or the rows that strDone picks.
+    ''' </summary>
+    Private Shared Sub SeedOpenSession(Optional ByVal strDone As String = "NODE_ID = 11")
         Execute("INSERT INTO CAND_CANDIDATES (ID, CAND_FIRST_NAME, CAND_LAST_NAME, CAND_DOB, CAND_EMPLOYEE_ID, PROF_ID) VALUES (5, 'Ann', 'Brown', '1980-01-01 00:00:00', 'brown_ann_01/01/1980', 1);" &
                 "INSERT INTO SESS_SESSIONS (ID, SESS_NUMBER, SESS_START_DATE, CAND_ID) VALUES (7, 1, '2026-12-01 00:00:00', 5);" &
-                "INSERT INTO MAPS_MAP_SESSION_TO_NODES (SESS_ID, NODE_ID, MAPS_IS_MANDATORY, MAPS_IS_DONE) SELECT 7, NODE_ID, MAPP_IS_MANDATORY, NODE_ID = 11 FROM MAPP_MAP_PROFILE_TO_NODES WHERE PROF_ID = 1;")
+                "INSERT INTO MAPS_MAP_SESSION_TO_NODES (SESS_ID, NODE_ID, MAPS_IS_MANDATORY, MAPS_IS_DONE) SELECT 7, NODE_ID, MAPP_IS_MANDATORY, " & strDone & " FROM MAPP_MAP_PROFILE_TO_NODES WHERE PROF_ID = 1;")
+    End Sub
+
+    Private Sub ResumeFirstSession()
+        Script.OnForm(Of frmLogOn)(Sub(f)
+                                       f.cmdResumeSession.PerformClick()
+                                       f.cboSelectUser.SelectedIndex = 0
+                                       f.cmdOK.PerformClick()
+                                   End Sub)
     End Sub
 
     <Fact>
@@ -277,18 +290,18 @@ Public Class ProgramTests
 
     <Fact>
     Public Sub TreeShowsTheCourseWithTheSessionsFlags()
-        Dim objTop As New List(Of String), objVoyage As New List(Of String)
+        Dim objTop As New List(Of String), objSections As New List(Of String), objVoyage As New List(Of String)
         Dim objFlags As New List(Of Object)
         SeedOpenSession()
-        Script.OnForm(Of frmLogOn)(Sub(f)
-                                       f.cmdResumeSession.PerformClick()
-                                       f.cboSelectUser.SelectedIndex = 0
-                                       f.cmdOK.PerformClick()
-                                   End Sub)
+        ResumeFirstSession()
         Script.OnMain(Sub(m)
                           Click(m, "GARLENIA Training")
                           For i As Integer = 0 To m.utvTree.Nodes.Count - 1
-                              objTop.Add(m.utvTree.Nodes(i).Key)
+                              objTop.Add(m.utvTree.Nodes(i).Text)
+                          Next
+                          Dim objRoot = m.utvTree.GetNodeByKey("K000")
+                          For i As Integer = 0 To objRoot.Nodes.Count - 1
+                              objSections.Add(objRoot.Nodes(i).Key)
                           Next
                           Dim objVoyageNode = m.utvTree.GetNodeByKey("K310")
                           For i As Integer = 0 To objVoyageNode.Nodes.Count - 1
@@ -303,7 +316,8 @@ Public Class ProgramTests
                       End Sub)
         RunProgram()
 
-        Assert.Equal(6, objTop.Count)
+        Assert.Equal({"GARLENIA Advanced Induction"}, objTop)
+        Assert.Equal({"K100", "K200", "K300", "K400", "K500", "K600"}, objSections)
         Assert.Equal({"Inerting", "Gassing Up", "Cooling Down", "Loading", "Loaded Passage", "Discharging", "Warming Up", "Purging with Inert Gas", "Gas Freeing"}, objVoyage)
         Assert.Equal(New Object() {True, True, True, True, Infragistics.Win.DefaultableBoolean.True, Infragistics.Win.DefaultableBoolean.False,
                      "", 0, "Equipment Questions"}, objFlags.ToArray())
@@ -421,7 +435,7 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
-    Public Sub TestNodeIsNotMarkedDoneAndAnUnknownModuleIs()
+    Public Sub TestNodeIsNotMarkedDoneAndAnUnknownModuleIsCompletingOnlyItsSection()
         LogOnNew("Reed", "Kim", "FULL COURSE")
         Script.OnMain(Sub(m)
                           Click(m, "GARLENIA Training")
@@ -435,6 +449,10 @@ Public Class ProgramTests
         Assert.Contains("Not Available|The section you are trying to view is not yet implemented", Script.Messages)
         Assert.False(IsDone(22))
         Assert.True(IsDone(41))
+        Assert.True(IsDone(4))
+        Assert.False(IsDone(0))
+        Assert.DoesNotContain(Script.Messages, Function(s) s.StartsWith("Required Sections Completed"))
+        Assert.IsType(Of DBNull)(Query("SELECT SESS_END_DATE FROM SESS_SESSIONS").Rows(0)(0))
     End Sub
 
     <Fact>
@@ -451,7 +469,7 @@ Public Class ProgramTests
                       End Sub)
         RunProgram()
 
-        Assert.Equal(New Object() {True, 6, False, False}, objSeen.ToArray())
+        Assert.Equal(New Object() {True, 1, False, False}, objSeen.ToArray())
     End Sub
 
     <Fact>

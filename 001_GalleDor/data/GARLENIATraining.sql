@@ -19,14 +19,16 @@ INSERT INTO PROF_PROFILES (ID, PROF_NAME) VALUES (1, 'INDUCTION');
 INSERT INTO PROF_PROFILES (ID, PROF_NAME) VALUES (2, 'FULL COURSE');
 
 -- INDUCTION: the introduction, the voyage cycle and the operations questions; node IDs as in CourseTree.txt.
+-- A node is mandatory in a profile when it holds a mandatory module of that profile, so that its parent
+-- waits for it; the root (0) completes once all of the profile's required material is done.
 INSERT INTO MAPP_MAP_PROFILE_TO_NODES (PROF_ID, NODE_ID, MAPP_IS_MANDATORY) VALUES
-    (1, 1, 0), (1, 11, 1), (1, 12, 0), (1, 3, 0), (1, 30, 0), (1, 31, 1), (1, 32, 1), (1, 33, 0), (1, 34, 0),
-    (1, 35, 0), (1, 36, 0), (1, 37, 0), (1, 38, 0), (1, 39, 0), (1, 6, 0), (1, 61, 1), (1, 62, 0);
--- FULL COURSE: every node, every module mandatory.
+    (1, 0, 1), (1, 1, 1), (1, 11, 1), (1, 12, 0), (1, 3, 1), (1, 30, 1), (1, 31, 1), (1, 32, 1), (1, 33, 0),
+    (1, 34, 0), (1, 35, 0), (1, 36, 0), (1, 37, 0), (1, 38, 0), (1, 39, 0), (1, 6, 1), (1, 61, 1), (1, 62, 0);
+-- FULL COURSE: every node, every module mandatory but the Design Test, which this package never marks done.
 INSERT INTO MAPP_MAP_PROFILE_TO_NODES (PROF_ID, NODE_ID, MAPP_IS_MANDATORY) VALUES
-    (2, 1, 0), (2, 11, 1), (2, 12, 1), (2, 2, 0), (2, 21, 1), (2, 22, 1), (2, 3, 0), (2, 30, 0), (2, 31, 1),
-    (2, 32, 1), (2, 33, 1), (2, 34, 1), (2, 35, 1), (2, 36, 1), (2, 37, 1), (2, 38, 1), (2, 39, 1), (2, 4, 0),
-    (2, 41, 1), (2, 5, 0), (2, 51, 1), (2, 6, 0), (2, 61, 1), (2, 62, 1);
+    (2, 0, 1), (2, 1, 1), (2, 11, 1), (2, 12, 1), (2, 2, 1), (2, 21, 1), (2, 22, 0), (2, 3, 1), (2, 30, 1),
+    (2, 31, 1), (2, 32, 1), (2, 33, 1), (2, 34, 1), (2, 35, 1), (2, 36, 1), (2, 37, 1), (2, 38, 1), (2, 39, 1),
+    (2, 4, 1), (2, 41, 1), (2, 5, 1), (2, 51, 1), (2, 6, 1), (2, 61, 1), (2, 62, 1);
 
 INSERT INTO TEST_TESTS (NODE_ID, TEST_IS_MULTIPLE) VALUES (22, 1);
 
