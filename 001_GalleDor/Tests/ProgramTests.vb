@@ -288,6 +288,11 @@ Public Class ProgramTests
         Assert.Equal(1, Query("SELECT * FROM SESS_SESSIONS").Rows.Count)
     End Sub
 
+    ''' <summary>The nodes of one level of the tree, in the order shown.</summary>
+    Private Shared Function InOrder(ByVal objNodes As Infragistics.Win.UltraWinTree.TreeNodesCollection) As IEnumerable(Of Infragistics.Win.UltraWinTree.UltraTreeNode)
+        Return Enumerable.Range(0, objNodes.Count).Select(Function(i) objNodes(i))
+    End Function
+
     <Fact>
     Public Sub TreeShowsTheCourseWithTheSessionsFlags()
         Dim objTop As New List(Of String), objSections As New List(Of String), objVoyage As New List(Of String)
@@ -296,17 +301,9 @@ Public Class ProgramTests
         ResumeFirstSession()
         Script.OnMain(Sub(m)
                           Click(m, "GARLENIA Training")
-                          For i As Integer = 0 To m.utvTree.Nodes.Count - 1
-                              objTop.Add(m.utvTree.Nodes(i).Text)
-                          Next
-                          Dim objRoot = m.utvTree.GetNodeByKey("K000")
-                          For i As Integer = 0 To objRoot.Nodes.Count - 1
-                              objSections.Add(objRoot.Nodes(i).Key)
-                          Next
-                          Dim objVoyageNode = m.utvTree.GetNodeByKey("K310")
-                          For i As Integer = 0 To objVoyageNode.Nodes.Count - 1
-                              objVoyage.Add(objVoyageNode.Nodes(i).Text)
-                          Next
+                          objTop.AddRange(InOrder(m.utvTree.Nodes).Select(Function(n) n.Text))
+                          objSections.AddRange(InOrder(m.utvTree.GetNodeByKey("K000").Nodes).Select(Function(n) n.Key))
+                          objVoyage.AddRange(InOrder(m.utvTree.GetNodeByKey("K310").Nodes).Select(Function(n) n.Text))
                           Dim objMandatoryDone = m.utvTree.GetNodeByKey("K101"), objOptional = m.utvTree.GetNodeByKey("K102")
                           objFlags.AddRange({objMandatoryDone.LeftImages(0) Is m.picIsMandatoryIcon.Image, objMandatoryDone.LeftImages(1) Is m.picIsDoneIcon.Image,
                               objOptional.LeftImages(0) Is m.picSpacerIcon.Image, objOptional.LeftImages(1) Is m.picSpacerIcon.Image,
