@@ -9,6 +9,7 @@ Public Class ProgramTests
 
     Private Shared ReadOnly DB As String = Application.StartupPath & "/db/GARLENIATraining.mdb"
     Private ReadOnly Script As New UiScript
+    Private ReadOnly m_objCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
 
     Public Sub New()
         ' Every test starts from the database as built, in the standard variant.
@@ -20,6 +21,7 @@ Public Class ProgramTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Script.Stop()
         IO.File.Delete(Application.StartupPath & "/Config")
+        Threading.Thread.CurrentThread.CurrentCulture = m_objCulture
     End Sub
 
     Private Sub RunProgram()
@@ -56,6 +58,11 @@ Public Class ProgramTests
     ''' <summary>Clicks a picture button.</summary>
     Private Shared Sub ClickPicture(ByVal objPicture As PictureBox)
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(objPicture, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Raises the window's Activated event, as the window manager does when the window gets the focus.</summary>
+    Private Shared Sub Activate(ByVal f As Form)
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
     End Sub
 
     ''' <summary>Types an event in the Director stand-in and sends it, as the movie would.</summary>
@@ -135,6 +142,8 @@ Public Class ProgramTests
         Script.OnMain(Sub(m)
                           objDoneIcon = m.picIsDoneIcon.Image
                           objIconShown = m.utvTree.GetNodeByKey("K101").LeftImages(1)
+                          ' The session's end date is written the same under a locale that writes dates with dots.
+                          Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
                           Click(m, "Exit Program")
                       End Sub)
         RunProgram()
@@ -351,11 +360,14 @@ Public Class ProgramTests
                           Click(m, "GARLENIA Training")
                           Start(m, "K102")
                       End Sub)
-        Script.OnForm(Of frmMoviePlayer)(Sub(f) f.cmdPlay.PerformClick())
+        Script.OnForm(Of frmMoviePlayer)(Sub(f) Activate(f))
         Script.Step(Function() UiScript.Find(Of frmMoviePlayer)().lblTimePosition.Text = "00:01",
                     Sub()
                         Dim f As frmMoviePlayer = UiScript.Find(Of frmMoviePlayer)()
                         f.cmdPause.PerformClick()
+                        ' Coming back to the window keeps the pause.
+                        Activate(f)
+                        objSeen.Add(CStr(f.tmrMovie.Enabled))
                         objSeen.Add(f.lblTimeDuration.Text)
                         f.cmdStop.PerformClick()
                         objSeen.Add(f.lblTimePosition.Text)
@@ -364,13 +376,15 @@ Public Class ProgramTests
         Script.OnMain(Sub(m) Click(m, "Exit Program"))
         RunProgram()
 
-        Assert.Equal({"00:20", "00:00"}, objSeen)
+        Assert.Equal({"False", "00:20", "00:00"}, objSeen)
         Assert.True(IsDone(12))
     End Sub
 
     <Fact>
     Public Sub QuestionBrowserStepsThroughTheQuestionsAndAnEmptyTableIsSaid()
         Dim objSeen As New List(Of Object)
+        ' The first two questions have pictures too large for the picture area, the third one that fits.
+        Execute("UPDATE QA_OPERATIONS SET QuestPic1 = 'system.png' WHERE ID < 3; UPDATE QA_OPERATIONS SET QuestPic1 = 'gauge.png' WHERE ID = 3")
         LogOnNew("Grey", "Sam", "INDUCTION")
         Script.OnMain(Sub(m)
                           Click(m, "GARLENIA Training")
@@ -379,15 +393,15 @@ Public Class ProgramTests
                           m.cmdStartButton.PerformClick()
                       End Sub)
         Script.OnForm(Of frmDBBrowser)(Sub(f)
-                                           objSeen.AddRange({f.lblQuestion.Text, f.imgPreviousQuestion.Visible})
+                                           objSeen.AddRange({f.lblQuestion.Text, f.imgPreviousQuestion.Visible, f.picPicture.Size})
                                            ClickPicture(f.imgAlways)
                                            objSeen.Add(f.txtAnswer.Text)
                                            ClickPicture(f.imgNextQuestion)
-                                           objSeen.AddRange({f.Text, f.picPicture.Visible, f.imgPreviousQuestion.Visible})
+                                           objSeen.AddRange({f.Text, f.picPicture.Visible, UiScript.Find(Of frmPicOverSize)() IsNot Nothing, f.imgPreviousQuestion.Visible})
                                            ClickPicture(f.imgNextQuestion)
-                                           objSeen.AddRange({f.picPicture.Visible, UiScript.Find(Of frmPicOverSize)() IsNot Nothing})
+                                           objSeen.AddRange({f.picPicture.Visible, UiScript.Find(Of frmPicOverSize)() Is Nothing})
                                            ClickPicture(f.imgPreviousQuestion)
-                                           objSeen.Add(UiScript.Find(Of frmPicOverSize)() Is Nothing)
+                                           objSeen.Add(UiScript.Find(Of frmPicOverSize)() IsNot Nothing)
                                            For i As Integer = 1 To 3
                                                ClickPicture(f.imgNextQuestion)
                                            Next
@@ -400,10 +414,10 @@ Public Class ProgramTests
                       End Sub)
         RunProgram()
 
-        Assert.Equal(New Object() {"Why are the cargo tanks inerted before gassing up?", False,
+        Assert.Equal(New Object() {"Why are the cargo tanks inerted before gassing up?", False, New Drawing.Size(500, 300),
                      vbCrLf & "To keep the oxygen content below the level at which the cargo vapour can burn.",
-                     " Questions and Answers > Q.2 - GARLENIA Advanced Induction", True, True,
-                     False, True, True,
+                     " Questions and Answers > Q.2 - GARLENIA Advanced Induction", False, True, True,
+                     True, True, True,
                      vbCrLf & vbCrLf & "Section completed.", False}, objSeen.ToArray())
         Assert.Contains("No Questions Found|No Questions found for this section", Script.Messages)
         Assert.True(IsDone(61))

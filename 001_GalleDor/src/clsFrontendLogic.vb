@@ -382,6 +382,7 @@ Public Class clsFrontendLogic
                             ' the reset is skipped.
                             m_strCurrentTopForm = "frmDirector"
                             m_objDirectorForm.ShowDialog()
+                            m_objDirectorForm.Dispose()
                             m_objDirectorForm = Nothing
                             m_strCurrentTopForm = "frmMain"
 
@@ -431,6 +432,7 @@ Public Class clsFrontendLogic
                             m_objMovieForm.InitialiseMovie(strFQMovieName)
                             m_strCurrentTopForm = "frmMoviePlayer"
                             m_objMovieForm.ShowDialog()
+                            m_objMovieForm.Dispose()
                             m_objMainForm.Refresh()
 
                             m_objMovieForm = Nothing
@@ -457,6 +459,7 @@ Public Class clsFrontendLogic
                         m_objDBBrowserForm.MainClass = Me
                         m_strCurrentTopForm = "frmDBBrowser"
                         m_objDBBrowserForm.ShowDialog()
+                        m_objDBBrowserForm.Dispose()
                         m_strCurrentTopForm = "frmMain"
                         priv_UpdateIsDoneInDB(gCurNodeKey)
                         Dim strNextHighestIncompleteParent As String
@@ -475,6 +478,7 @@ Public Class clsFrontendLogic
                         m_objGARLENIAPropertiesForm.MainClass = Me
                         m_strCurrentTopForm = "frmGARLENIAPhys"
                         m_objGARLENIAPropertiesForm.ShowDialog()
+                        m_objGARLENIAPropertiesForm.Dispose()
                         m_strCurrentTopForm = "frmMain"
                         priv_UpdateIsDoneInDB(gCurNodeKey)
                         Dim strNextHighestIncompleteParent As String
@@ -624,10 +628,10 @@ NotFound:
 
             objCommand.Connection = objConnection
             objCommand.CommandType = CommandType.Text
-            ' The date goes inside # marks in month/day/year order, which is the order Jet reads
-            ' date literals.
+            ' The date goes inside # marks in month/day/year order with slashes, whatever the
+            ' locale, which is how Jet reads date literals.
             objCommand.CommandText = "Update SESS_SESSIONS set " _
-            & "SESS_END_DATE=#" & Format(Now(), "MM/dd/yyyy") & "# WHERE ID=" & CStr(gSessionID)
+            & "SESS_END_DATE=#" & Now().ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture) & "# WHERE ID=" & CStr(gSessionID)
             objConnection.Open()
             objCommand.ExecuteNonQuery()
 
@@ -636,6 +640,8 @@ NotFound:
             g_boolCanCloseSession = False
         Catch ex As Exception
             MsgBox("Error" & vbCrLf & ex.Message, 64, "Error Writing Session End Date")
+        Finally
+            objConnection.Close()
         End Try
 
     End Sub
@@ -908,6 +914,8 @@ NotFound:
             objCommand2.ExecuteNonQuery()
         Catch ex As Exception
             MsgBox("Error updating session information in Database " & vbCrLf & ex.Message, 64, "Database Error")
+        Finally
+            objConnection.Close()
         End Try
 
     End Sub
@@ -1070,9 +1078,9 @@ NotFound:
         objAdap.Fill(objDataTable)
 
         If objDataTable.Rows.Count = 0 Then 'We must insert
-            objComm2.CommandText = "INSERT INTO RSLT_RESULTS (SESS_ID, TEST_ID, RSLT_RESULT) VALUES(" & gSessionID & ", " & intTestID & ", " & CStr(dblResult) & ")"
+            objComm2.CommandText = "INSERT INTO RSLT_RESULTS (SESS_ID, TEST_ID, RSLT_RESULT) VALUES(" & gSessionID & ", " & intTestID & ", " & dblResult.ToString(Globalization.CultureInfo.InvariantCulture) & ")"
         Else 'We must update
-            objComm2.CommandText = "Update RSLT_RESULTS set RSLT_RESULT=" & CStr(dblResult) & " WHERE SESS_ID=" & _
+            objComm2.CommandText = "Update RSLT_RESULTS set RSLT_RESULT=" & dblResult.ToString(Globalization.CultureInfo.InvariantCulture) & " WHERE SESS_ID=" & _
             CStr(gSessionID) & " AND TEST_ID=" & CStr(intTestID)
         End If
         Try
@@ -1217,6 +1225,8 @@ NotFound:
             objCommand2.ExecuteNonQuery()
         Catch ex As Exception
             MsgBox("Error updating session information in Database " & vbCrLf & ex.Message, 64, "Database Error")
+        Finally
+            objConnection.Close()
         End Try
 
     End Sub

@@ -10,8 +10,8 @@ Friend Class frmDBBrowser
     Dim mTotRecNum As Integer
     Dim mCurRec As Integer
     ''' <summary>
-    ''' This is the index into mReadOrder, not a row number. It reaches mTotRecNum only on the end
-    ''' screen.
+    ''' This is the index into mReadOrder, not a row number. The end screen keeps the last one,
+    ''' mTotRecNum - 1.
     ''' </summary>
     Dim mPos As Integer
     Dim mTitleBar As String
@@ -236,7 +236,9 @@ Err_Init:
             PositionPictureInFormOrShowOversize()
         End If
 
-        ' Widths above 1050 get the larger fonts. Narrower windows use 14 and 12 point.
+        ' Widths above 1050 get the larger fonts. Narrower windows use 14 and 12 point. The fonts
+        ' they replace are released.
+        Dim objOldQuestionFont As Font = lblQuestion.Font, objOldSectionFont As Font = lblSection.Font
         Select Case Me.Width
             Case Is > 1050 'and up to 1280
                 lblQuestion.Font = New Font("Times New Roman", 16, FontStyle.Regular)
@@ -245,6 +247,8 @@ Err_Init:
                 lblQuestion.Font = New Font("Times New Roman", 14, FontStyle.Regular)
                 lblSection.Font = New Font("Arial", 12, FontStyle.Underline Or FontStyle.Bold)
         End Select
+        objOldQuestionFont.Dispose()
+        objOldSectionFont.Dispose()
 
         Me.Refresh()
     End Sub
@@ -440,8 +444,10 @@ Err_DispPic:
             m_objPicOversizeForm = Nothing
         End If
 
-        ' mPos now equals the record count. The end screen hides navigation and leaves only Exit.
+        ' Past the last question comes the end screen, which hides navigation and leaves only Exit.
+        ' It keeps the last position, so the bar is full and a further Enter shows it again.
         If mPos > mTotRecNum - 1 Then
+            mPos = mTotRecNum - 1
             ResizePanProgress()
 
             Me.Cursor = System.Windows.Forms.Cursors.Default

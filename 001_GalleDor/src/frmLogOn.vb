@@ -273,6 +273,8 @@ Public Class frmLogOn
         While odr.Read()
             cboProfileType.Items.Add(odr.Item("PROF_NAME"))
         End While
+        odr.Close()
+        oCON.Close()
 
         m_boolPopulating = False
 

@@ -205,9 +205,9 @@ Public Class frmMoviePlayer
     End Sub
     Private Sub cmdVolDown_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdVolDown.Click
         cmdVolUp.Image = picVolUp.Image
-        ' Volume moves in steps of 100 within 0 to 1000. Anything below 100 drops to 0, for
+        ' Volume moves in steps of 100 within 0 to 1000. Anything up to 100 drops to 0, for
         ' example 50 becomes 0, and the mute button starts blinking.
-        If mCls.volumeLevel >= 100 Then
+        If mCls.volumeLevel > 100 Then
             mCls.volumeLevel = mCls.volumeLevel - 100
         Else
             mCls.volumeLevel = 0
@@ -313,9 +313,13 @@ Public Class frmMoviePlayer
         If mCls.volumeLevel > 0 Then cmdMute.Image = picMute.Image
     End Sub
     ''' <summary>
-    ''' Activated fires every time the form regains focus, so Play is triggered each time.
+    ''' Activated fires every time the form regains focus. Only the first one starts the movie, so a
+    ''' pause or stop stays when the user comes back to the window.
     ''' </summary>
     Private Sub frmMoviePlayer_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+        Static boolStarted As Boolean
+        If boolStarted Then Exit Sub
+        boolStarted = True
         cmdPlay_Click(sender, e)
     End Sub
 

@@ -113,6 +113,10 @@ Namespace Global.System.Data.OleDb
             Return m_rdr.Read()
         End Function
 
+        Public Sub Close()
+            m_rdr.Close()
+        End Sub
+
         Default Public ReadOnly Property Item(name As String) As Object
             Get
                 Return m_rdr(name)
