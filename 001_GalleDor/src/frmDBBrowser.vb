@@ -53,13 +53,13 @@ Friend Class frmDBBrowser
     End Property
 
     Private Sub frmDBBrowser_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Activated
-        ' Despite its name this flag is False on the first activation, so the saved position is
-        ' applied once and later activations exit straight away.
-        Static FirstTime As Boolean
-        If FirstTime Then
+        ' The saved position is applied on the first activation only; later activations exit
+        ' straight away.
+        Static AlreadyActivated As Boolean
+        If AlreadyActivated Then
             Exit Sub
         Else
-            FirstTime = True
+            AlreadyActivated = True
         End If
 
         ' A value of 0 means no position has been saved yet.
@@ -76,27 +76,27 @@ Friend Class frmDBBrowser
     Private Sub frmDBBrowser_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         On Error GoTo Err_Init
 
-        Dim glob_Sunset1DB As OleDb.OleDbConnection = New OleDb.OleDbConnection
-        Dim glob_Sunset1Cmd As OleDb.OleDbCommand = New OleDb.OleDbCommand
-        Dim glob_DataAdapter As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter
+        Dim objConnection As New OleDb.OleDbConnection
+        Dim objCommand As New OleDb.OleDbCommand
+        Dim objDataAdapter As New OleDb.OleDbDataAdapter
 
         m_dsDB = New DataSet
         m_boolPermanentDisplay = False
 
         DisplaySection()
-        glob_Sunset1DB.ConnectionString = [GLOBAL].gConnectionString
-        glob_Sunset1Cmd.CommandType = CommandType.Text
-        glob_Sunset1Cmd.CommandText = "Select * from " & [GLOBAL].gLeafParameter
-        glob_Sunset1Cmd.Connection = glob_Sunset1DB
-        glob_DataAdapter.SelectCommand = glob_Sunset1Cmd
-        glob_DataAdapter.Fill(m_dsDB, "CurrentTable")
+        objConnection.ConnectionString = [GLOBAL].gConnectionString
+        objCommand.CommandType = CommandType.Text
+        objCommand.CommandText = "Select * from " & [GLOBAL].gLeafParameter
+        objCommand.Connection = objConnection
+        objDataAdapter.SelectCommand = objCommand
+        objDataAdapter.Fill(m_dsDB, "CurrentTable")
 
         'Number of record in the table
         mTotRecNum = m_dsDB.Tables("CurrentTable").Rows.Count
 
         ' The steps below index row 0 and mReadOrder(0), so an empty section must stop here.
         If mTotRecNum < 1 Then
-            MsgBox("No Questions found for this section", 64, "No Questions Found")
+            MsgBox("No Questions found for this section", MsgBoxStyle.Information, "No Questions Found")
             Me.Close()
             Exit Sub
         End If
@@ -107,24 +107,24 @@ Friend Class frmDBBrowser
         ' Indices run from 0 to mTotRecNum - 1, one per row.
         ReDim mReadOrder(mTotRecNum - 1)
 
-        Dim mRandom(mTotRecNum - 1) As Integer
+        Dim intRandomKeys(mTotRecNum - 1) As Integer
 
         Randomize()
 
         mReadOrder(0) = 0
-        mRandom(0) = 0
+        intRandomKeys(0) = 0
 
         ' mReadOrder starts as 0..n-1, so unshuffled mode reads rows in table order. Each row gets
         ' a random key from 0 to n-1; for n = 5, CInt(4 * Rnd()) gives 0..4, and keys can repeat.
         For inx = 0 To mTotRecNum - 1
             mReadOrder(inx) = inx
-            mRandom(inx) = CInt((mTotRecNum - 1) * Rnd())
+            intRandomKeys(inx) = CInt((mTotRecNum - 1) * Rnd())
         Next inx
 
         If [GLOBAL].gboolIsRandom = True Then
-            ' Only mReadOrder is used after this point; mRandom serves as the key array passed
+            ' Only mReadOrder is used after this point; intRandomKeys serves as the key array passed
             ' with it.
-            [GLOBAL].SelectionSort2(mRandom, mReadOrder)
+            [GLOBAL].SelectionSort2(intRandomKeys, mReadOrder)
         End If
 
         mPos = 0
@@ -290,7 +290,7 @@ Err_Init:
     Private Sub frmDBBrowser_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress, txtAnswer.KeyPress
         ' Enter on the form or the answer box moves forward. Handled stops the key from being
         ' processed further.
-        If e.KeyChar = ChrW(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             GoToNextQuestion()
             e.Handled = True
         End If
@@ -343,7 +343,7 @@ Err_Init:
         e.Graphics.DrawImage(Me.picTitleBackground.Image, 0, 0, panTitleBox.Width, panTitleBox.Height)
     End Sub
 
-    Private Sub frmMultiChoice_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DoubleClick
+    Private Sub frmDBBrowser_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DoubleClick
         ' Double-click advances only while Next is visible, so it stops on the end screen.
         If imgNextQuestion.Visible = True Then
             GoToNextQuestion()
@@ -391,17 +391,17 @@ Err_Init:
 
     Private Sub DisplayPicture()
 
-        Dim strPicNameDummy As String
+        Dim strPicFile As String
         On Error GoTo Err_DispPic
         ' The old image is cleared first so a question without a picture shows none. A named file
         ' that is missing is skipped silently.
         picPicture.Visible = False
         picPicture.Image = Nothing
 
-        strPicNameDummy = Trim(lblPicFile.Text)
-        If strPicNameDummy <> "" Then
-            If Dir(gPath & "\DBImg\" & strPicNameDummy) <> "" Then
-                picPicture.Image = System.Drawing.Image.FromFile(gPath & "/DBImg/" & strPicNameDummy)
+        strPicFile = Trim(lblPicFile.Text)
+        If strPicFile <> "" Then
+            If Dir(gPath & "\DBImg\" & strPicFile) <> "" Then
+                picPicture.Image = System.Drawing.Image.FromFile(gPath & "/DBImg/" & strPicFile)
                 ' The picture's own size: the hidden box is not sized to it yet under Mono.
                 mPicHeight = picPicture.Image.Height
                 mPicWidth = picPicture.Image.Width
@@ -413,7 +413,7 @@ Err_Init:
 Err_DispPic:
         ' Error 53 is file not found. The picture stays hidden and the question remains usable.
         If Err.Number = 53 Then
-            MsgBox("Unable to access the file" & vbCrLf & [GLOBAL].gPath & "\DBImg\" & strPicNameDummy & vbCrLf & "Try to uninstall then reinstall the program.", MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, " Error")
+            MsgBox("Unable to access the file" & vbCrLf & [GLOBAL].gPath & "\DBImg\" & strPicFile & vbCrLf & "Try to uninstall then reinstall the program.", MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, " Error")
             picPicture.Visible = False
             Exit Sub
         Else
