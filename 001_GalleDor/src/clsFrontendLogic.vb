@@ -45,7 +45,7 @@ Public Class clsFrontendLogic
 
     Friend Sub init()
 
-        Dim strIniFilePath As String
+        Dim strDBFilePath As String
         Dim strContent As String = ""
 
         gPath = Application.StartupPath
@@ -91,9 +91,9 @@ Public Class clsFrontendLogic
 
             'ASSIGN THE MDB FILE
             gConnectionString = "PROVIDER=Microsoft.Jet.OLEDB.4.0; Data Source=" & gPath & "\db\" & gDBName & "; Jet OLEDB:Database Password=<DB_PASSWORD>;"
-            strIniFilePath = gPath & "\db\" & gDBName
-            If Dir(strIniFilePath) = "" Then
-                MsgBox(strIniFilePath & " was not found" & vbCrLf & "The program cannot run without this file", 64, "File not found - " & gDBName)
+            strDBFilePath = gPath & "\db\" & gDBName
+            If Dir(strDBFilePath) = "" Then
+                MsgBox(strDBFilePath & " was not found" & vbCrLf & "The program cannot run without this file", MsgBoxStyle.Information, "File not found - " & gDBName)
                 Exit Sub
             End If
 
@@ -120,7 +120,7 @@ Public Class clsFrontendLogic
 
         Catch Ex As Exception
 
-            MsgBox("Error in BL init() due to" & vbCrLf & Ex.Message, 48, "Error")
+            MsgBox("Error in BL init() due to" & vbCrLf & Ex.Message, MsgBoxStyle.Exclamation, "Error")
             Exit Sub
 
         End Try
@@ -136,8 +136,8 @@ Public Class clsFrontendLogic
 
         Dim blnIsDone As Boolean
         Dim blnIsMandatory As Boolean
-        Dim hashNodeData As New Hashtable
-        Dim objNode As New FPSOTreeClass.clsFPSONode
+        Dim hashNodeData As Hashtable
+        Dim objNode As FPSOTreeClass.clsFPSONode
         Dim objCommand As New OleDb.OleDbCommand
         Dim objConnection As New OleDb.OleDbConnection
         Dim objDataAdapter As New OleDb.OleDbDataAdapter
@@ -174,7 +174,7 @@ Public Class clsFrontendLogic
                 MsgBox(CStr(intNoNodesAdded) & " nodes were not found." & vbCrLf & "The Training database you are using is not consistent with the Tree Structure used in this version of the program.", MsgBoxStyle.OkOnly + MsgBoxStyle.ApplicationModal + MsgBoxStyle.Exclamation, "Nodes Missing from Tree")
             End If
         Catch ex As Exception
-            MsgBox("Error: " & ex.Message, 64, "Error")
+            MsgBox("Error: " & ex.Message, MsgBoxStyle.Information, "Error")
         End Try
 
     End Sub
@@ -198,7 +198,7 @@ Public Class clsFrontendLogic
         ' The message does not stop the method. A missing file then makes OpenRead throw, and with
         ' no Try here the exception reaches the caller.
         If Dir(strSerializeFilePath) = "" Then
-            MsgBox("Cannot find Data for Tree", 64, "File not Found" & strSerializeFilePath)
+            MsgBox("Cannot find Data for Tree", MsgBoxStyle.Information, "File not Found" & strSerializeFilePath)
         End If
 
         myFileStream = System.IO.File.OpenRead(strSerializeFilePath)
@@ -211,8 +211,8 @@ Public Class clsFrontendLogic
 
     Friend Sub pub_ShowTree()
 
-        Dim hshNodeData As New Hashtable
-        Dim objNode As New FPSOTreeClass.clsFPSONode
+        Dim hshNodeData As Hashtable
+        Dim objNode As FPSOTreeClass.clsFPSONode
 
         Try
             hshNodeData = m_objTreeClass.NodeData()
@@ -221,7 +221,7 @@ Public Class clsFrontendLogic
             Next objNode
 
         Catch ex As Exception
-            MsgBox("Error showing tree" & vbCrLf & ex.Message, 64, "Error")
+            MsgBox("Error showing tree" & vbCrLf & ex.Message, MsgBoxStyle.Information, "Error")
         Finally
         End Try
 
@@ -234,10 +234,10 @@ Public Class clsFrontendLogic
     ''' </summary>
     Private Sub priv_AddNodeToTree(ByVal objNode As FPSOTreeClass.clsFPSONode)
 
-        Dim objParentNode As New Infragistics.Win.UltraWinTree.UltraTreeNode
-        Dim objSiblingNode As New Infragistics.Win.UltraWinTree.UltraTreeNode
-        Dim objAddedNode As New Infragistics.Win.UltraWinTree.UltraTreeNode
-        Dim objSiblingFPSONode As New FPSOTreeClass.clsFPSONode
+        Dim objParentNode As Infragistics.Win.UltraWinTree.UltraTreeNode
+        Dim objSiblingNode As Infragistics.Win.UltraWinTree.UltraTreeNode
+        Dim objAddedNode As Infragistics.Win.UltraWinTree.UltraTreeNode
+        Dim objSiblingFPSONode As FPSOTreeClass.clsFPSONode
 
         If (m_objMainForm.utvTree.GetNodeByKey(objNode.NodeKey) Is Nothing) Then 'node is not currently in tree
             If (objNode.ParentNodeKey = "") Then 'node is a top level node, no ParentKey
@@ -249,8 +249,8 @@ Public Class clsFrontendLogic
             Else  'node is NOT a top level node, it has a parent, which will be added first
 
                 If (m_objMainForm.utvTree.GetNodeByKey(objNode.ParentNodeKey) Is Nothing) Then 'if Parent node is not in the Tree, add it first
-                    Dim hshNodeData As New Hashtable
-                    Dim objParentCandidate As New FPSOTreeClass.clsFPSONode
+                    Dim hshNodeData As Hashtable
+                    Dim objParentCandidate As FPSOTreeClass.clsFPSONode
                     hshNodeData = m_objTreeClass.NodeData
                     objParentCandidate = CType(hshNodeData.Item(objNode.ParentNodeKey), FPSOTreeClass.clsFPSONode)
                     Call priv_AddNodeToTree(objParentCandidate)
@@ -335,7 +335,7 @@ Public Class clsFrontendLogic
 
     Friend Sub LaunchModule()
 
-        Dim objSiblingNode As Infragistics.Win.UltraWinTree.UltraTreeNode = New Infragistics.Win.UltraWinTree.UltraTreeNode
+        Dim objNextNode As Infragistics.Win.UltraWinTree.UltraTreeNode
         ' Unless Pr left mdRes at exactly 9257, the section is forced to 99. That is outside 1 to
         ' 6, so the Select below never runs and no module launches.
         If mdRes <> 9257 Then
@@ -387,7 +387,7 @@ Public Class clsFrontendLogic
                             m_strCurrentTopForm = "frmMain"
 
                         Catch Ex As Exception
-                            MsgBox("Sorry, an error has occurred", 64, "Error")
+                            MsgBox("Sorry, an error has occurred", MsgBoxStyle.Information, "Error")
                         End Try
 
                         'update repeated section
@@ -413,9 +413,9 @@ Public Class clsFrontendLogic
                         ' NextDirectorStart changes this key.
                         If (Not msNextNodeKeyToStart = "") Then
                             gCurNodeKey = msNextNodeKeyToStart
-                            objSiblingNode = m_objMainForm.utvTree.GetNodeByKey(gCurNodeKey)
-                            objSiblingNode.BringIntoView()
-                            objSiblingNode.Selected = True
+                            objNextNode = m_objMainForm.utvTree.GetNodeByKey(gCurNodeKey)
+                            objNextNode.BringIntoView()
+                            objNextNode.Selected = True
                             PreviewModule(gCurNodeKey)
                             Call LaunchModule()
                         End If
@@ -439,7 +439,7 @@ Public Class clsFrontendLogic
                             m_strCurrentTopForm = "frmMain"
 
                         Catch Ex As Exception
-                            MsgBox("Sorry, an error has occurred", 64, "Error")
+                            MsgBox("Sorry, an error has occurred", MsgBoxStyle.Information, "Error")
                         End Try
 
                         priv_UpdateIsDoneInDB(gCurNodeKey)
@@ -497,7 +497,7 @@ Public Class clsFrontendLogic
                     ' Unknown actions still mark the node done, so a module shown as not
                     ' implemented counts toward completion.
                     Case Else 'Other Cases
-                        MsgBox("The section you are trying to view is not yet implemented", 64, "Not Available")
+                        MsgBox("The section you are trying to view is not yet implemented", MsgBoxStyle.Information, "Not Available")
 
                         priv_UpdateIsDoneInDB(gCurNodeKey)
 
@@ -639,7 +639,7 @@ NotFound:
             ' counts as closable.
             g_boolCanCloseSession = False
         Catch ex As Exception
-            MsgBox("Error" & vbCrLf & ex.Message, 64, "Error Writing Session End Date")
+            MsgBox("Error" & vbCrLf & ex.Message, MsgBoxStyle.Information, "Error Writing Session End Date")
         Finally
             objConnection.Close()
         End Try
@@ -726,8 +726,8 @@ NotFound:
         Dim intNodeID As Integer
         Dim blnIsMandatory As Boolean
 
-        Dim intRn As Integer
-        Dim dtRn As Date
+        Dim intNumSessions As Integer
+        Dim dtStartDate As Date
 
         objDataConnection.ConnectionString = gConnectionString
         objDataCommand.Connection = objDataConnection
@@ -765,13 +765,13 @@ NotFound:
         objDataCommand.CommandType = CommandType.Text
         objDataCommand.CommandText = "SELECT SESS_NUMBER, SESS_START_DATE, CAND_ID FROM SESS_SESSIONS WHERE CAND_ID=" & CStr(gUserID)
         objDataAdapter.Fill(g_dsDB, "SESS_SESSIONS")
-        intRn = g_dsDB.Tables("SESS_SESSIONS").Rows.Count
+        intNumSessions = g_dsDB.Tables("SESS_SESSIONS").Rows.Count
 
         ' The session number is the candidate's earlier session count plus one. For example, 3
         ' earlier sessions give SESS_NUMBER 4. gSessionID holds this number only until the ID
         ' lookup below replaces it.
-        gSessionID = intRn + 1
-        dtRn = Now.Date
+        gSessionID = intNumSessions + 1
+        dtStartDate = Now.Date
 
         ''ADD NEW SESSION TO DB
         With g_dsDB.Tables("SESS_SESSIONS").Rows
@@ -779,7 +779,7 @@ NotFound:
             ' SESS_START_DATE, CAND_ID.
             Dim objDataRow As DataRow = g_dsDB.Tables("SESS_SESSIONS").NewRow()
             objDataRow(0) = gSessionID
-            objDataRow(1) = dtRn
+            objDataRow(1) = dtStartDate
             objDataRow(2) = gUserID
             .Add(objDataRow)
         End With
@@ -797,7 +797,7 @@ NotFound:
         objDataCommand1.Parameters.Add("@CandidateID", OleDb.OleDbType.Integer, 1, "CAND_ID")
         objDataCommand1.Connection = objDataConnection
 
-        objDataAdapter.InsertCommand = (objDataCommand1)
+        objDataAdapter.InsertCommand = objDataCommand1
         Try
             objDataAdapter.Update(g_dsDB.GetChanges, "SESS_SESSIONS")
             ' AcceptChanges clears pending rows in the whole DataSet, so the later GetChanges
@@ -880,7 +880,7 @@ NotFound:
         Dim objCommand1 As New OleDb.OleDbCommand
         Dim objCommand2 As New OleDb.OleDbCommand
         Dim objConnection As New OleDb.OleDbConnection
-        Dim objDataAdapater As New OleDb.OleDbDataAdapter
+        Dim objDataAdapter As New OleDb.OleDbDataAdapter
         Dim objDataSet As New DataSet
         Dim intNodeID As Integer
 
@@ -889,17 +889,17 @@ NotFound:
         objConnection.ConnectionString = gConnectionString
         objCommand1.Connection = objConnection
         objCommand2.Connection = objConnection
-        objDataAdapater.SelectCommand = objCommand1
+        objDataAdapter.SelectCommand = objCommand1
         objCommand1.CommandText = "SELECT ID FROM NODE_TREE_NODES WHERE NODE_KEY=?"
         ' A Nothing key is sent as "", which matches no row and takes the not-found path below.
         objCommand1.Parameters.AddWithValue("@NodeKey", If(strNodeKey, ""))
-        objDataAdapater.Fill(objDataSet) 'run the command in the DB
+        objDataAdapter.Fill(objDataSet) 'run the command in the DB
 
         ' Exactly one node row is required. With zero or several matches, nothing is written.
         If objDataSet.Tables(0).Rows.Count = 1 Then
             intNodeID = CInt(objDataSet.Tables(0).Rows(0).Item("ID"))
         Else
-            MsgBox("NodeID not found", 64, "Error")
+            MsgBox("NodeID not found", MsgBoxStyle.Information, "Error")
             Exit Sub '' Error condition - node key not found
         End If
 
@@ -913,7 +913,7 @@ NotFound:
             objConnection.Open()
             objCommand2.ExecuteNonQuery()
         Catch ex As Exception
-            MsgBox("Error updating session information in Database " & vbCrLf & ex.Message, 64, "Database Error")
+            MsgBox("Error updating session information in Database " & vbCrLf & ex.Message, MsgBoxStyle.Information, "Database Error")
         Finally
             objConnection.Close()
         End Try
@@ -932,11 +932,10 @@ NotFound:
         'Return the FIRST completed parent
         'Calling sub will call this function with success parent etc
 
-        Dim hashNdata As New Hashtable
-        Dim objCurrentNode As New FPSOTreeClass.clsFPSONode
-        Dim intNumChild As Integer
-        Dim intDoneChild As Integer
-        Dim objParentNode As New FPSOTreeClass.clsFPSONode
+        Dim hashNdata As Hashtable
+        Dim objCurrentNode As FPSOTreeClass.clsFPSONode
+        Dim intUndoneMandatoryChild As Integer
+        Dim objParentNode As FPSOTreeClass.clsFPSONode
         Dim strParentNodeKey As String
 
         'a - Change the node Status to Done 
@@ -959,18 +958,16 @@ NotFound:
 
             objParentNode = CType(hashNdata.Item(strParentNodeKey), FPSOTreeClass.clsFPSONode)
             If objParentNode.IsDone = True Then Return ""
-            intNumChild = objParentNode.NumChildren
-            intDoneChild = 0
-            ' Despite its name, intDoneChild counts mandatory children that are still NOT done.
+            intUndoneMandatoryChild = 0
             ' Non-mandatory children never block the parent. For example, 3 children of which 1 is
             ' mandatory and done gives 0, so the parent is completed.
             For Each objCurrentNode In hashNdata.Values 'Count mandatory child nodes of parent that are not done yet
                 If objCurrentNode.ParentNodeKey = strParentNodeKey Then
-                    If (objCurrentNode.IsMandatory AndAlso Not objCurrentNode.IsDone) Then intDoneChild = intDoneChild + 1
+                    If (objCurrentNode.IsMandatory AndAlso Not objCurrentNode.IsDone) Then intUndoneMandatoryChild = intUndoneMandatoryChild + 1
                 End If
             Next objCurrentNode
 
-            If intDoneChild = 0 Then 'If no mandatory child is left undone then mark parent as done and return its key
+            If intUndoneMandatoryChild = 0 Then 'If no mandatory child is left undone then mark parent as done and return its key
 
                 objParentNode.IsDone = True
                 Return strParentNodeKey
@@ -988,9 +985,9 @@ NotFound:
     ''' </summary>
     Private Sub priv_RefreshUltraTreeIcons(ByVal strNodeKey As String)
 
-        Dim objAddedNode As New Infragistics.Win.UltraWinTree.UltraTreeNode
-        Dim hashNodeData As New Hashtable
-        Dim objFPSONode As New FPSOTreeClass.clsFPSONode
+        Dim objAddedNode As Infragistics.Win.UltraWinTree.UltraTreeNode
+        Dim hashNodeData As Hashtable
+        Dim objFPSONode As FPSOTreeClass.clsFPSONode
 
         hashNodeData = m_objTreeClass.NodeData
         objFPSONode = CType(hashNodeData.Item(strNodeKey), FPSOTreeClass.clsFPSONode)
@@ -1011,8 +1008,8 @@ NotFound:
 
     End Sub
     Private Function priv_TestIsDone() As Boolean
-        Dim hashNodeData As New Hashtable
-        Dim objCurrentNode As New FPSOTreeClass.clsFPSONode
+        Dim hashNodeData As Hashtable
+        Dim objCurrentNode As FPSOTreeClass.clsFPSONode
 
 
         hashNodeData = m_objTreeClass.NodeData
@@ -1087,7 +1084,7 @@ NotFound:
             ObjCon.Open()
             objComm2.ExecuteNonQuery()
         Catch ex As Exception
-            MsgBox("Error Saving Test Result" & vbCrLf & ex.Message, 64, "Error Saving Test Result")
+            MsgBox("Error Saving Test Result" & vbCrLf & ex.Message, MsgBoxStyle.Information, "Error Saving Test Result")
         Finally
             ObjCon.Close()
         End Try
@@ -1101,27 +1098,27 @@ NotFound:
     ''' </summary>
     Private Function TestPassed() As Boolean
 
-        Dim dblFm As Double
-        Dim intRCa As Integer
-        Dim intRIn As Integer
-        Dim intR7C As Integer
+        Dim dblScore As Double
+        Dim intCorrect As Integer
+        Dim intIncorrect As Integer
+        Dim intOther As Integer
 
         Try
-            intRCa = gRes(gCurSection - 1, 0)
-            intRIn = gRes(gCurSection - 1, 1)
-            intR7C = gRes(gCurSection - 1, 2)
+            intCorrect = gRes(gCurSection - 1, 0)
+            intIncorrect = gRes(gCurSection - 1, 1)
+            intOther = gRes(gCurSection - 1, 2)
 
-            If intRCa + intRIn + intR7C <> 0 Then
+            If intCorrect + intIncorrect + intOther <> 0 Then
 
                 'Calculate Score
 
-                dblFm = intRCa / (intRCa + intRIn + intR7C)
+                dblScore = intCorrect / (intCorrect + intIncorrect + intOther)
 
                 'Save Score to Database If and only if test was originally Mandatory
 
-                If priv_TestWasMandatory(gCurNodeKey) Then priv_SaveTestResult(dblFm)
+                If priv_TestWasMandatory(gCurNodeKey) Then priv_SaveTestResult(dblScore)
 
-                If dblFm >= 0.5 Then
+                If dblScore >= 0.5 Then
                     Return True
                 Else
                     Return False
@@ -1135,7 +1132,7 @@ NotFound:
             End If
 
         Catch ex As Exception
-            MsgBox("Error in clsFrontendLogic.TestPassed" & vbCrLf & ex.Message, 64, "Error")
+            MsgBox("Error in clsFrontendLogic.TestPassed" & vbCrLf & ex.Message, MsgBoxStyle.Information, "Error")
             TestPassed = True 'Have to assume a true condition
         End Try
 
@@ -1150,7 +1147,6 @@ NotFound:
         Dim objCommand As New OleDb.OleDbCommand
         Dim objDataAdapter As New OleDb.OleDbDataAdapter
         Dim objDataSet As New DataSet
-        Dim intNodeID As Integer
 
         objConnection.ConnectionString = gConnectionString
         objCommand.Connection = objConnection
@@ -1161,9 +1157,7 @@ NotFound:
         objDataAdapter.SelectCommand = objCommand
         objDataAdapter.Fill(objDataSet, "NODE_DATA")
 
-        intNodeID = CInt(objDataSet.Tables("NODE_DATA").Rows(0).Item("ID"))
-
-        pub_GetNodeID = intNodeID
+        pub_GetNodeID = CInt(objDataSet.Tables("NODE_DATA").Rows(0).Item("ID"))
 
     End Function
 
@@ -1177,12 +1171,11 @@ NotFound:
         'When a node is deemed mandatory we want to mark any nodes with the same parent as mandatory
         'ADDED FOR REALTIME DEMO - LATER SHOULD BE MOVED TO PROFILE
 
-        Dim hashNodeData As New Hashtable
+        Dim hashNodeData As Hashtable
         Dim intNumSiblings As Integer
-        Dim objCurrentNode As New FPSOTreeClass.clsFPSONode
+        Dim objCurrentNode As FPSOTreeClass.clsFPSONode
         Dim strParentNodeKey As String
-        Dim objFPSOTree As New FPSOTreeClass.clsFPSOTree
-        Dim objFPSONode As New FPSOTreeClass.clsFPSONode
+        Dim objFPSONode As FPSOTreeClass.clsFPSONode
 
         hashNodeData = m_objTreeClass.NodeData
         objCurrentNode = CType(hashNodeData.Item(strNodeKey), FPSOTreeClass.clsFPSONode)
@@ -1224,7 +1217,7 @@ NotFound:
             objConnection.Open()
             objCommand2.ExecuteNonQuery()
         Catch ex As Exception
-            MsgBox("Error updating session information in Database " & vbCrLf & ex.Message, 64, "Database Error")
+            MsgBox("Error updating session information in Database " & vbCrLf & ex.Message, MsgBoxStyle.Information, "Database Error")
         Finally
             objConnection.Close()
         End Try
@@ -1233,8 +1226,8 @@ NotFound:
 
     Private Function priv_TestWasMandatory(ByVal strNodeKey As String) As Boolean
 
-        Dim hashNodeData As New Hashtable
-        Dim objCurrentNode As New FPSOTreeClass.clsFPSONode
+        Dim hashNodeData As Hashtable
+        Dim objCurrentNode As FPSOTreeClass.clsFPSONode
 
         hashNodeData = m_objTreeClass.NodeData
         objCurrentNode = CType(hashNodeData.Item(strNodeKey), FPSOTreeClass.clsFPSONode)
@@ -1249,7 +1242,7 @@ NotFound:
 
         Dim objConnection As New OleDb.OleDbConnection
         Dim objCommand As New OleDb.OleDbCommand
-        Dim objDataAdapater As New OleDb.OleDbDataAdapter
+        Dim objDataAdapter As New OleDb.OleDbDataAdapter
         Dim objDataSet As New DataSet
         Dim intNodeID As Integer
 
@@ -1262,8 +1255,8 @@ NotFound:
         objCommand.Connection = objConnection
         objCommand.CommandType = CommandType.Text
         objCommand.CommandText = "SELECT * FROM TEST_TESTS WHERE NODE_ID=" & intNodeID
-        objDataAdapater.SelectCommand = objCommand
-        objDataAdapater.Fill(objDataSet, "TESTS")
+        objDataAdapter.SelectCommand = objCommand
+        objDataAdapter.Fill(objDataSet, "TESTS")
 
         priv_TestIsMultipleChoice = objDataSet.Tables("TESTS").Rows(0).Item("TEST_IS_MULTIPLE")
 
