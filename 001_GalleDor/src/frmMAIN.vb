@@ -25,7 +25,7 @@ Public Class frmMain
 
 #Region "Custom Declarations - classes etc..."
 
-    Public MAINBKGROUNDCOLOUR As Drawing.Color = System.Drawing.Color.FromArgb(CType(179, Byte), CType(223, Byte), CType(210, Byte))
+    Public MAINBKGROUNDCOLOUR As Drawing.Color = System.Drawing.Color.FromArgb(179, 223, 210)
 
     Private m_objMainClass As clsFrontendLogic
     Private m_objLogOnForm As frmLogOn
@@ -43,8 +43,8 @@ Public Class frmMain
 #Region "Custom Properties - Setter/Getters"
 
     Friend WriteOnly Property MainClass() As clsFrontendLogic
-        Set(m_objMainClass As clsFrontendLogic)
-            Me.m_objMainClass = m_objMainClass
+        Set(ByVal Value As clsFrontendLogic)
+            m_objMainClass = Value
         End Set
     End Property
 
@@ -58,23 +58,23 @@ Public Class frmMain
 
 
         'Before any other action, check if there is only one instance of the program running
-        Dim g_intNumOfInstances As Integer
+        Dim intNumOfInstances As Integer
         Try
             ' The count includes this process, so a value above 1 means another copy with the
             ' same process name is running. If the lookup throws, the count is 0 and startup
             ' goes on.
-            g_intNumOfInstances = System.Diagnostics.Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess.ProcessName).Length
+            intNumOfInstances = System.Diagnostics.Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess.ProcessName).Length
         Catch ex As Exception
-            g_intNumOfInstances = 0
+            intNumOfInstances = 0
         End Try
         ' End stops the program at once, so the Closing and Closed handlers below do not run
         ' for this instance.
-        If g_intNumOfInstances > 1 Then
+        If intNumOfInstances > 1 Then
             MsgBox( _
             "Please allow enough time for the program to start." & vbCrLf & _
             "Double-click only ONCE on the program icon or you will get" & vbCrLf & _
             "multiple instances of the program trying to load at the same time." & vbCrLf & _
-            "You have currently started " & g_intNumOfInstances & " instances of the program." & vbCrLf & _
+            "You have currently started " & intNumOfInstances & " instances of the program." & vbCrLf & _
             "This instance will be closed.", MsgBoxStyle.Exclamation, _
             "Two or more instances of the program in memory")
             End
@@ -238,7 +238,7 @@ Public Class frmMain
 
     Private Sub utvTree_AfterSelect(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinTree.SelectEventArgs) Handles utvTree.AfterSelect
 
-        Dim objNodeSelected As New Infragistics.Win.UltraWinTree.UltraTreeNode
+        Dim objNodeSelected As Infragistics.Win.UltraWinTree.UltraTreeNode
 
         ' With no new selection, the previous node's globals stay as they were.
         If e.NewSelections.Count = 0 Then Exit Sub
@@ -333,7 +333,7 @@ Public Class frmMain
             Case "c1CmdMnu_HelpUpdate"
 
                 Dim ansr As MsgBoxResult
-                ansr = MsgBox("Start Internet update module?", CType(MsgBoxStyle.Question + MsgBoxStyle.YesNo, MsgBoxStyle), "Internet Update")
+                ansr = MsgBox("Start Internet update module?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Internet Update")
                 If ansr = MsgBoxResult.No Then
                     Exit Sub
                 End If
@@ -343,7 +343,7 @@ Public Class frmMain
                     ' message below is shown.
                     System.Diagnostics.Process.Start(gPath & "\WiseUpdt.exe")
                 Catch e As Exception
-                    MsgBox("Unable to start the Internet update module:" & Chr(13) & Chr(10) & gPath & "\WiseUpdt.exe" & Chr(13) & Chr(10) & _
+                    MsgBox("Unable to start the Internet update module:" & vbCrLf & gPath & "\WiseUpdt.exe" & vbCrLf & _
                     "due to: " & e.Message, MsgBoxStyle.Exclamation, _
                     "Update Error")
                 End Try
@@ -362,7 +362,7 @@ Public Class frmMain
         '    Recreate the tree of modules from serialized data
         '=============================================================
         If Me.utvTree.Nodes.Count > 0 Then
-            Dim objFirstNode As New Infragistics.Win.UltraWinTree.UltraTreeNode
+            Dim objFirstNode As Infragistics.Win.UltraWinTree.UltraTreeNode
             objFirstNode = Me.utvTree.Nodes(0)
 
             'Store state of all nodes in the tree in order to restore it
@@ -420,7 +420,7 @@ Public Class frmMain
 
         '    Stores in class level hashtable the state of all nodes (recursive)
         '=============================================================
-        Dim objNode As New Infragistics.Win.UltraWinTree.UltraTreeNode
+        Dim objNode As Infragistics.Win.UltraWinTree.UltraTreeNode
         Dim nodeEnumerator As Infragistics.Win.UltraWinTree.NodeEnumerator
         Dim strKey As String
         Dim strState As String
@@ -447,7 +447,7 @@ Public Class frmMain
 
         '    Restores from class level hashtable the state of all nodes (recursive)
         '=============================================================
-        Dim objNode As New Infragistics.Win.UltraWinTree.UltraTreeNode
+        Dim objNode As Infragistics.Win.UltraWinTree.UltraTreeNode
         Dim nodeEnumerator As Infragistics.Win.UltraWinTree.NodeEnumerator
         Dim strKey As String
         Dim strState As String
