@@ -426,17 +426,17 @@ Public Class frmLogOn
 #Region "Private Methods"
 
     ''' <summary>
-    ''' The argument is the employee key taken from USERS, not a display name.
+    ''' The argument is the employee key taken from USERS.
     ''' </summary>
-    Private Sub priv_PopulateUserDetails(ByVal strUserName As String)
+    Private Sub priv_PopulateUserDetails(ByVal strEmpID As String)
 
         Dim oSQLcmd_AllRecords As System.Data.OleDb.OleDbCommand
         Dim oCON As New OleDbConnection
         Dim oDA As New System.Data.OleDb.OleDbDataAdapter
-        Dim odrFaculty As System.Data.DataTable
+        Dim dtCandidate As System.Data.DataTable
 
         oSQLcmd_AllRecords = New System.Data.OleDb.OleDbCommand
-        odrFaculty = New System.Data.DataTable
+        dtCandidate = New System.Data.DataTable
 
         oCON.ConnectionString = gConnectionString
         oSQLcmd_AllRecords.Connection = oCON
@@ -447,20 +447,20 @@ Public Class frmLogOn
                 "WHERE CAND_EMPLOYEE_ID = ?"
         ' OleDb matches "?" placeholders by position, not by name, so the parameter order must
         ' follow the order of "?" in the SQL.
-        oSQLcmd_AllRecords.Parameters.AddWithValue("@EmpID", strUserName)
+        oSQLcmd_AllRecords.Parameters.AddWithValue("@EmpID", strEmpID)
 
         oDA.SelectCommand = oSQLcmd_AllRecords
-        oDA.Fill(odrFaculty)
+        oDA.Fill(dtCandidate)
 
         ' Only an exact single match is copied. With zero or several rows, the fields below show
         ' whatever the members held before.
-        If odrFaculty.Rows.Count = 1 Then
-            With odrFaculty.Rows.Item(0)
+        If dtCandidate.Rows.Count = 1 Then
+            With dtCandidate.Rows.Item(0)
 
-                m_strFName = glob_GetDBString(odrFaculty.Rows.Item(0), "CAND_FIRST_NAME")
-                m_strLName = glob_GetDBString(odrFaculty.Rows.Item(0), "CAND_LAST_NAME")
-                m_dateDOB = glob_GetDBDateTime(odrFaculty.Rows.Item(0), "CAND_DOB")
-                m_strProfileType = glob_GetDBString(odrFaculty.Rows.Item(0), "PROF_NAME")
+                m_strFName = glob_GetDBString(dtCandidate.Rows.Item(0), "CAND_FIRST_NAME")
+                m_strLName = glob_GetDBString(dtCandidate.Rows.Item(0), "CAND_LAST_NAME")
+                m_dateDOB = glob_GetDBDateTime(dtCandidate.Rows.Item(0), "CAND_DOB")
+                m_strProfileType = glob_GetDBString(dtCandidate.Rows.Item(0), "PROF_NAME")
 
             End With
         End If
@@ -474,7 +474,7 @@ Public Class frmLogOn
 
         oCON.Close()
         oSQLcmd_AllRecords = Nothing
-        odrFaculty = Nothing
+        dtCandidate = Nothing
 
     End Sub
 
