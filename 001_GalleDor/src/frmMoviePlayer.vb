@@ -1,9 +1,9 @@
 Public Class frmMoviePlayer
-    Private mCls As New csMovieLibraryPro.csMovieLibrary 'Class that plays the movie
+    Private mMovieLibrary As New csMovieLibraryPro.csMovieLibrary 'Class that plays the movie
     ''' <summary>
     ''' boolInLoop is True only while the position bar is being dragged.
     ''' </summary>
-    Private garleniaMousePos As Long, boolInLoop As Boolean  'To find mouse pointer location
+    Private lngMousePos As Long, boolInLoop As Boolean  'To find mouse pointer location
     Private intDurationInMS As Integer, intDurationInSec As Integer  'Duration of movie
     Private strTimeDuration As String
     Private intRestoreVolume As Integer '*** To hold the volumelevel before mute button is pressed
@@ -20,13 +20,13 @@ Public Class frmMoviePlayer
         If Not System.IO.File.Exists(strMovieName) Then
             MsgBox("The movie file " & strMovieName & " doesn't exist.", MsgBoxStyle.Exclamation, "Error - file missing") : Exit Sub
         End If
-        mCls.filename = strMovieName
+        mMovieLibrary.filename = strMovieName
         ' The movie is rendered into panMovieWindow through the panel's window handle.
-        mCls.openMovieInWindow(panMovieWindow.Handle.ToInt32)
-        mCls.sizeLocateMovie(0, 0, panMovieWindow.Width, panMovieWindow.Height)
+        mMovieLibrary.openMovieInWindow(panMovieWindow.Handle.ToInt32)
+        mMovieLibrary.sizeLocateMovie(0, 0, panMovieWindow.Width, panMovieWindow.Height)
 
-        intDurationInMS = mCls.durationInMS
-        intDurationInSec = mCls.durationInSec
+        intDurationInMS = mMovieLibrary.durationInMS
+        intDurationInSec = mMovieLibrary.durationInSec
         Dim intMin As Integer, intSec As Integer
         ' For example, 125 s gives "02:05". Lengths of 100 minutes or more show three minute
         ' digits.
@@ -38,30 +38,30 @@ Public Class frmMoviePlayer
         intRestoreVolume = 500
         cmdPause.Image = cmdPause.BackgroundImage
         ' A starting level of 0 shows the muted state at once.
-        If mCls.volumeLevel = 0 Then
+        If mMovieLibrary.volumeLevel = 0 Then
             cmdVolDown.Image = cmdVolDown.BackgroundImage
             tmrMute.Enabled = True
-        ElseIf mCls.volumeLevel >= 1000 Then
+        ElseIf mMovieLibrary.volumeLevel >= 1000 Then
             cmdVolUp.Image = cmdVolUp.BackgroundImage
         End If
     End Sub
 
     Private Sub cmdPlay_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPlay.Click
         ' Leaving pause stops the blinking and restores the normal pause image.
-        If mCls.isMoviePaused Then
+        If mMovieLibrary.isMoviePaused Then
             tmrPause.Enabled = False
             cmdPause.Image = picPause.Image
         End If
-        mCls.playMovie()
+        mMovieLibrary.playMovie()
         cmdPlay.Image = picPlay.BackgroundImage
         tmrMovie.Enabled = True
     End Sub
 
     Private Sub cmdStop_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdStop.Click
         ' The position is reset before stopping, so the next Play starts from the beginning.
-        If mCls.isMoviePaused Then tmrPause.Enabled = False : cmdPause.Image = picPause.Image
-        mCls.positionInMS = 0  'Position at beginning of movie
-        mCls.stopMovie()
+        If mMovieLibrary.isMoviePaused Then tmrPause.Enabled = False : cmdPause.Image = picPause.Image
+        mMovieLibrary.positionInMS = 0  'Position at beginning of movie
+        mMovieLibrary.stopMovie()
         cmdPlay.Image = picPlay.Image
         picPosBar.Left = picPosition.Left
         lblTimePosition.Text = "00:00"
@@ -70,15 +70,15 @@ Public Class frmMoviePlayer
 
     Private Sub cmdPause_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPause.Click
         ' With nothing playing or paused there is nothing to pause or resume.
-        If Not mCls.isMoviePaused And Not mCls.isMoviePlaying Then Exit Sub  'No button to press
-        If Not mCls.isMoviePaused Then
+        If Not mMovieLibrary.isMoviePaused And Not mMovieLibrary.isMoviePlaying Then Exit Sub  'No button to press
+        If Not mMovieLibrary.isMoviePaused Then
             tmrMovie.Enabled = False
-            mCls.pauseMovie()
+            mMovieLibrary.pauseMovie()
             tmrPause.Enabled = True
             cmdPlay.Image = picPlay.Image
         Else
             tmrPause.Enabled = False
-            mCls.resumeMovie()
+            mMovieLibrary.resumeMovie()
             cmdPause.Image = picPause.Image
             tmrMovie.Enabled = True
             cmdPlay.Image = picPlay.BackgroundImage
@@ -87,9 +87,9 @@ Public Class frmMoviePlayer
     Private Sub tmrMovie_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrMovie.Tick
         Dim intPositionMS As Integer, intMin As Integer, intSec As Integer
         Dim strTimePosition As String
-        intPositionMS = mCls.positionInMS
-        intMin = mCls.positionInSec \ 60
-        intSec = mCls.positionInSec Mod 60
+        intPositionMS = mMovieLibrary.positionInMS
+        intMin = mMovieLibrary.positionInSec \ 60
+        intSec = mMovieLibrary.positionInSec Mod 60
         strTimePosition = Format(intMin, "00") & ":" & Format(intSec, "00")
         lblTimePosition.Text = strTimePosition
         ' A zero or negative duration would divide by zero, so the bar is parked at the start
@@ -111,10 +111,10 @@ Public Class frmMoviePlayer
             ' the loop never ends.
             Do  'Button can move along a line
                 Me.Cursor = Cursors.Hand
-                garleniaMousePos = Cursor.Position.X
+                lngMousePos = Cursor.Position.X
                 ' Cursor.Position is in screen coordinates. The form's Left, a 4 px offset and the
                 ' grab point e.X are subtracted to keep the bar under the pointer.
-                picPosBar.Left = garleniaMousePos - Me.Left - 4 - e.X
+                picPosBar.Left = lngMousePos - Me.Left - 4 - e.X
                 System.Windows.Forms.Application.DoEvents()
             Loop While boolInLoop
             Me.Cursor = Cursors.Default
@@ -138,7 +138,7 @@ Public Class frmMoviePlayer
         If Not boolInLoop Then Exit Sub
         ' Record whether the movie was playing before seeking, because setting positionInMS starts
         ' playback.
-        boolPlaying = mCls.isMoviePlaying
+        boolPlaying = mMovieLibrary.isMoviePlaying
         If picPosBar.Left <= picPosition.Left Then
             picPosBar.Left = picPosition.Left
         End If
@@ -154,10 +154,10 @@ Public Class frmMoviePlayer
         'The differences in operation are obvious when the slider bar is used. When the movie is paused and the slider button moved to a new
         'position, it jumps straight to the new position, whereas for the MP3 player, it plays the movie at the new position.
 
-        mCls.positionInMS = intPositionMS
+        mMovieLibrary.positionInMS = intPositionMS
         '*** If the movie was paused then return it to the paused state as it sets itself to play when the 'positionInMS' function is used.
         If Not boolPlaying Then
-            mCls.pauseMovie()
+            mMovieLibrary.pauseMovie()
         End If
         boolInLoop = False
     End Sub
@@ -165,11 +165,11 @@ Public Class frmMoviePlayer
         'When clicked on the picPosition control, jump to that location
         Dim intPositionMS As Integer
         Dim boolPlaying As Boolean  'Records if pressed pause to pause movie at new location
-        boolPlaying = mCls.isMoviePlaying
-        garleniaMousePos = Cursor.Position.X
+        boolPlaying = mMovieLibrary.isMoviePlaying
+        lngMousePos = Cursor.Position.X
         ' Screen X less the form's Left and a fixed 40 px offset gives the bar's new left edge.
         ' The result is clamped to the track below.
-        picPosBar.Left = garleniaMousePos - Me.Left - 40
+        picPosBar.Left = lngMousePos - Me.Left - 40
         'Check if outside bounds
         If picPosBar.Left <= picPosition.Left Then
             picPosBar.Left = picPosition.Left
@@ -178,26 +178,26 @@ Public Class frmMoviePlayer
             picPosBar.Left = picPosition.Left + picPosition.Width - picPosBar.Width
         End If
         intPositionMS = (picPosBar.Left - picPosition.Left) / (picPosition.Width - picPosBar.Width) * intDurationInMS
-        mCls.positionInMS = intPositionMS
+        mMovieLibrary.positionInMS = intPositionMS
         'Re-pause the movie if had been pressed
         If Not boolPlaying Then
-            mCls.pauseMovie()
+            mMovieLibrary.pauseMovie()
         End If
     End Sub
     Private Sub cmdMute_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdMute.Click
         'Mute button is pressed
-        If mCls.volumeLevel > 0 Then
+        If mMovieLibrary.volumeLevel > 0 Then
             ' Keep the level so that unmuting can return to it.
-            intRestoreVolume = mCls.volumeLevel
-            mCls.muteSoundOutput = True
+            intRestoreVolume = mMovieLibrary.volumeLevel
+            mMovieLibrary.muteSoundOutput = True
             tmrMute.Enabled = True
             cmdVolDown.Image = cmdVolDown.BackgroundImage
             cmdVolUp.Image = picVolUp.Image
         Else  'Unmuting
             ' If the level was 0 when the movie opened, this restores the default of 500 set in
             ' InitialiseMovie.
-            mCls.volumeLevel = intRestoreVolume
-            mCls.muteSoundOutput = False
+            mMovieLibrary.volumeLevel = intRestoreVolume
+            mMovieLibrary.muteSoundOutput = False
             tmrMute.Enabled = False
             cmdVolDown.Image = picVolDown.Image
             cmdMute.Image = picMute.Image
@@ -207,10 +207,10 @@ Public Class frmMoviePlayer
         cmdVolUp.Image = picVolUp.Image
         ' Volume moves in steps of 100 within 0 to 1000. Anything up to 100 drops to 0, for
         ' example 50 becomes 0, and the mute button starts blinking.
-        If mCls.volumeLevel > 100 Then
-            mCls.volumeLevel = mCls.volumeLevel - 100
+        If mMovieLibrary.volumeLevel > 100 Then
+            mMovieLibrary.volumeLevel = mMovieLibrary.volumeLevel - 100
         Else
-            mCls.volumeLevel = 0
+            mMovieLibrary.volumeLevel = 0
             cmdVolDown.Image = cmdVolDown.BackgroundImage
             tmrMute.Enabled = True
         End If
@@ -222,12 +222,12 @@ Public Class frmMoviePlayer
             cmdVolDown.Image = picVolDown.Image
             cmdMute.Image = picMute.Image
         End If
-        mCls.muteSoundOutput = False
+        mMovieLibrary.muteSoundOutput = False
         ' Levels above 900 are capped at 1000, for example 950 becomes 1000.
-        If mCls.volumeLevel <= 900 Then
-            mCls.volumeLevel = mCls.volumeLevel + 100
+        If mMovieLibrary.volumeLevel <= 900 Then
+            mMovieLibrary.volumeLevel = mMovieLibrary.volumeLevel + 100
         Else
-            mCls.volumeLevel = 1000
+            mMovieLibrary.volumeLevel = 1000
             cmdVolUp.Image = cmdVolUp.BackgroundImage
         End If
     End Sub
@@ -260,21 +260,21 @@ Public Class frmMoviePlayer
     End Sub
     Private Sub cmdPlay_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPlay.MouseLeave
         ' The Play highlight stays on while the movie is playing.
-        If Not mCls.isMoviePlaying Then
+        If Not mMovieLibrary.isMoviePlaying Then
             cmdPlay.Image = picPlay.Image
         End If
     End Sub
     Private Sub cmdPause_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPause.MouseEnter
-        If Not mCls.isMoviePaused And Not mCls.isMoviePlaying Then '*** ADDED 1.3, checked if the movie is playing
+        If Not mMovieLibrary.isMoviePaused And Not mMovieLibrary.isMoviePlaying Then '*** ADDED 1.3, checked if the movie is playing
             cmdPause.Image = cmdPause.BackgroundImage
         Else
             cmdPause.Image = picPause.BackgroundImage
         End If
     End Sub
     Private Sub cmdPause_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPause.MouseLeave
-        If Not mCls.isMoviePaused And Not mCls.isMoviePlaying Then 'ADDED 1.3, to show it properly
+        If Not mMovieLibrary.isMoviePaused And Not mMovieLibrary.isMoviePlaying Then 'ADDED 1.3, to show it properly
             cmdPause.Image = cmdPause.BackgroundImage
-        ElseIf Not mCls.isMoviePaused Then
+        ElseIf Not mMovieLibrary.isMoviePaused Then
             cmdPause.Image = picPause.Image
         End If
     End Sub
@@ -285,20 +285,20 @@ Public Class frmMoviePlayer
         cmdStop.Image = picStop.Image
     End Sub
     Private Sub cmdVolDown_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdVolDown.MouseEnter
-        If mCls.volumeLevel > 0 Then
+        If mMovieLibrary.volumeLevel > 0 Then
             cmdVolDown.Image = picVolDown.BackgroundImage
         Else
             cmdVolDown.Image = cmdVolDown.BackgroundImage
         End If
     End Sub
     Private Sub cmdVolDown_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdVolDown.MouseLeave
-        If mCls.volumeLevel > 0 Then cmdVolDown.Image = picVolDown.Image Else cmdVolDown.Image = cmdVolDown.BackgroundImage
+        If mMovieLibrary.volumeLevel > 0 Then cmdVolDown.Image = picVolDown.Image Else cmdVolDown.Image = cmdVolDown.BackgroundImage
     End Sub
     Private Sub cmdVolUp_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdVolUp.MouseEnter
-        If mCls.volumeLevel < 1000 Then cmdVolUp.Image = picVolUp.BackgroundImage Else cmdVolUp.Image = cmdVolUp.BackgroundImage
+        If mMovieLibrary.volumeLevel < 1000 Then cmdVolUp.Image = picVolUp.BackgroundImage Else cmdVolUp.Image = cmdVolUp.BackgroundImage
     End Sub
     Private Sub cmdVolUp_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdVolUp.MouseLeave
-        If mCls.volumeLevel < 1000 Then cmdVolUp.Image = picVolUp.Image Else cmdVolUp.Image = cmdVolUp.BackgroundImage
+        If mMovieLibrary.volumeLevel < 1000 Then cmdVolUp.Image = picVolUp.Image Else cmdVolUp.Image = cmdVolUp.BackgroundImage
     End Sub
     Private Sub cmdExit_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdExit.MouseEnter
         cmdExit.Image = picExit.BackgroundImage
@@ -310,7 +310,7 @@ Public Class frmMoviePlayer
         cmdMute.Image = picMute.BackgroundImage
     End Sub
     Private Sub cmdMute_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdMute.MouseLeave
-        If mCls.volumeLevel > 0 Then cmdMute.Image = picMute.Image
+        If mMovieLibrary.volumeLevel > 0 Then cmdMute.Image = picMute.Image
     End Sub
     ''' <summary>
     ''' Activated fires every time the form regains focus. Only the first one starts the movie, so a
