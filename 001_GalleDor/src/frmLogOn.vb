@@ -1,8 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Data.DataRow
-Imports System.DateTime
 Imports System.Data.OleDb
 
 Public Class frmLogOn
@@ -430,26 +428,26 @@ Public Class frmLogOn
     ''' </summary>
     Private Sub priv_PopulateUserDetails(ByVal strEmpID As String)
 
-        Dim oSQLcmd_AllRecords As System.Data.OleDb.OleDbCommand
+        Dim oSQLcmd_Candidate As System.Data.OleDb.OleDbCommand
         Dim oCON As New OleDbConnection
         Dim oDA As New System.Data.OleDb.OleDbDataAdapter
         Dim dtCandidate As System.Data.DataTable
 
-        oSQLcmd_AllRecords = New System.Data.OleDb.OleDbCommand
+        oSQLcmd_Candidate = New System.Data.OleDb.OleDbCommand
         dtCandidate = New System.Data.DataTable
 
         oCON.ConnectionString = gConnectionString
-        oSQLcmd_AllRecords.Connection = oCON
+        oSQLcmd_Candidate.Connection = oCON
 
         'Get further Select string - add where suitable
-        oSQLcmd_AllRecords.CommandType = CommandType.Text
-        oSQLcmd_AllRecords.CommandText = "SELECT * FROM CAND_CANDIDATES LEFT JOIN PROF_PROFILES ON CAND_CANDIDATES.PROF_ID = PROF_PROFILES.ID " & _
+        oSQLcmd_Candidate.CommandType = CommandType.Text
+        oSQLcmd_Candidate.CommandText = "SELECT * FROM CAND_CANDIDATES LEFT JOIN PROF_PROFILES ON CAND_CANDIDATES.PROF_ID = PROF_PROFILES.ID " & _
                 "WHERE CAND_EMPLOYEE_ID = ?"
         ' OleDb matches "?" placeholders by position, not by name, so the parameter order must
         ' follow the order of "?" in the SQL.
-        oSQLcmd_AllRecords.Parameters.AddWithValue("@EmpID", strEmpID)
+        oSQLcmd_Candidate.Parameters.AddWithValue("@EmpID", strEmpID)
 
-        oDA.SelectCommand = oSQLcmd_AllRecords
+        oDA.SelectCommand = oSQLcmd_Candidate
         oDA.Fill(dtCandidate)
 
         ' Only an exact single match is copied. With zero or several rows, the fields below show
@@ -473,7 +471,7 @@ Public Class frmLogOn
         cboProfileType.Text = m_strProfileType
 
         oCON.Close()
-        oSQLcmd_AllRecords = Nothing
+        oSQLcmd_Candidate = Nothing
         dtCandidate = Nothing
 
     End Sub
