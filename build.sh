@@ -8,7 +8,7 @@ dotnet build GalleDor.sln
 runner=$(dotnet nuget locals global-packages --list | sed 's/^[^:]*: *//')xunit.runner.console/2.9.3/tools/net452
 log=$(mktemp)
 status=0
-for tests in 002_MIRARIA/Tests/bin/Debug/net48/MIRARIA.Tests.dll 001_GalleDor/Tests/bin/Debug/net48/GalleDor.Tests.dll; do
+for tests in MIRARIA/Tests/bin/Debug/net48/MIRARIA.Tests.dll GalleDor/Tests/bin/Debug/net48/GalleDor.Tests.dll; do
   folder=$(dirname "$tests")
   cp "$runner"/* "$folder"
   rm -f "$folder"/ReadMe_Seamanship*.txt "$folder"/db/*.built

@@ -5,7 +5,7 @@
 # no display. Optional: the port of the unlock service stand-in (default 8431).
 set -eu
 top=$(cd "$(dirname "$0")" && pwd)
-program=$top/001_GalleDor/src/bin/Debug/net48
+program=$top/GalleDor/src/bin/Debug/net48
 port=${1:-8431}
 mono "$top/stubs/UnlockService/bin/Debug/net48/UnlockService.exe" "$port" > /dev/null &
 trap "kill $! 2> /dev/null" EXIT
